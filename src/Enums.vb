@@ -60,6 +60,11 @@ Public Enum TelleLorCMD As Byte
     CMD_GET_BOARD_MODE = 26
     CMD_SET_PULSE_CONFIG = 27
     CMD_GET_PULSE_CONFIG = 28
+    CMD_SET_CONFIG1 = 1
+    CMD_GET_CONFIG1 = 2
+    CMD_GET_ALTERED_PARAMS = 2
+    CMD_GET_JOY_AXIS = 29
+    CMD_GET_MOUSE_DIRECTIONS = 30
     CMD_RESET = 127
 End Enum
 
@@ -94,7 +99,59 @@ Public Enum USBMaximumPOVModes
     REMAP_TO_BUTTONS = 1
 End Enum
 
+Public Enum modifiers
+    none = 0
+End Enum
+
 Public Enum MidaNexBoardModes
+    NULL = -1
     MODE_64_BUTTONS = 0
     MODE_128_BUTTONS = 1
+End Enum
+
+''' <summary>
+''' Keyboard modifier bits, as ViewKeyboard and USBMiniKeyv3View write them as literals.
+''' </summary>
+Public Enum TelleLorModifier As Byte
+    USB_PUZZLE_CTRL_L = &H1
+    USB_PUZZLE_SHIFT_L = &H2
+    USB_PUZZLE_ALT_L = &H4
+    USB_PUZZLE_GUI_L = &H8
+    USB_PUZZLE_CTRL_R = &H10
+    USB_PUZZLE_SHIFT_R = &H20
+    USB_PUZZLE_ALT_R = &H40
+    USB_PUZZLE_GUI_R = &H80
+End Enum
+
+Public Enum TelleLorKeyboardModifier As Byte
+    USB_LEFT_CTRL = &H1
+    USB_LEFT_SHIFT = &H2
+    USB_LEFT_ALT = &H4
+    USB_LEFT_GUI = &H8
+    USB_RIGHT_CTRL = &H10
+    USB_RIGHT_SHIFT = &H20
+    USB_RIGHT_ALT = &H40
+    USB_RIGHT_GUI = &H80
+End Enum
+
+''' <summary>
+''' Button indices in the bit order of telleLor4PDeserializer.
+''' </summary>
+Public Enum buttonMap
+    p1_up = 0
+    p1_down = 1
+    p1_left = 2
+    p1_right = 3
+    p1_retrode_btn0 = 4
+    p1_retrode_btn1 = 5
+    p1_retrode_btn2 = 6
+    p1_retrode_btn3 = 7
+    p2_up = 8
+    p2_down = 9
+    p2_left = 10
+    p2_right = 11
+    p2_retrode_btn0 = 12
+    p2_retrode_btn1 = 13
+    p2_retrode_btn2 = 14
+    p2_retrode_btn3 = 15
 End Enum

@@ -10,4 +10,5 @@ Public Enum POVPositions
     downLeft = 5
     left = 6
     leftUp = 7
+    invalid = 8
 End Enum

@@ -183,8 +183,7 @@ Partial Public Class TelleLor2P
     End Sub
 
     ''' <summary>
-    ''' Disposes both the device and this control. _artWorkOptions is dereferenced without a check,
-    ''' so startRefreshingDevice must have run first.
+    ''' Disposes both the device and this control.
     ''' </summary>
     Public Sub stopRefreshingDevice()
         If Not IsNothing(Me._modelWatched) Then
@@ -193,7 +192,10 @@ Partial Public Class TelleLor2P
             End If
             Me._modelWatched.Dispose()
         End If
-        Me._artWorkOptions.getWMP.close()
+        Try
+            Me._artWorkOptions.getWMP.close()
+        Catch ex As Exception
+        End Try
         Me.Dispose()
     End Sub
 
@@ -302,6 +304,7 @@ Partial Public Class TelleLor2P
             deviceData.initialAutoFireCanEnableDisable = 0
         End If
         deviceData.POVState(0) = Me._viewJoystick1.modelObjects()._POV.position
+        deviceData.mapP1POV2Analog = Me._viewJoystick1.modelObjects()._RemapPOV2Analogs.value
         ' Button 10 in special mode sets the per-joystick autofire flag.
         If Me._viewJoystick1.modelObjects()._buttons(10).BackgroundMode = buttonModes.special Then
             deviceData.autoFireEnabled(0) = 1
@@ -314,6 +317,7 @@ Partial Public Class TelleLor2P
             End If
         Next
         deviceData.POVState(1) = Me._viewJoystick2.modelObjects()._POV.position
+        deviceData.mapP2POV2Analog = Me._viewJoystick2.modelObjects()._RemapPOV2Analogs.value
         If Me._viewJoystick2.modelObjects()._buttons(10).BackgroundMode = buttonModes.special Then
             deviceData.autoFireEnabled(1) = 1
         End If

@@ -1,7 +1,6 @@
 Imports System.Windows.forms
 Imports HidLibrary
 Imports System.Threading
-Imports System.Threading.TimerCallback
 
 
 Partial Public Class TelleLor2PKey
@@ -19,7 +18,10 @@ Partial Public Class TelleLor2PKey
     Dim _modelWatched As HidDevice
     Dim _viewJoystick1 As ViewJoystickPOVDigButt
     Dim _viewJoystick2 As ViewJoystickPOVDigButt
-    Dim _viewKeyboard As ViewKeyboard
+    ''' <summary>
+    ''' A ViewKeyboard here; TelleLorPlus2PKey puts its ViewKeyboardPlus in it instead.
+    ''' </summary>
+    Protected _viewKeyboard As Object
 
     Private deviceMode As TelleLorDeviceMode
     Dim _firstDeviceData As Boolean
@@ -113,8 +115,9 @@ Partial Public Class TelleLor2PKey
             End If
         End If
         _modelWatched = objectWatched
-        ' Only product id &HFFF5 is treated as joystick mode. Any other id means hybrid.
-        If _modelWatched.Attributes.ProductId = &HFFF5 Then  '65525 dec
+        ' Only product ids &HFFF5 and &HFFF7 (Puzzle+) are treated as joystick mode. Any other id
+        ' means hybrid.
+        If _modelWatched.Attributes.ProductId = &HFFF5 Or _modelWatched.Attributes.ProductId = &HFFF7 Then  '65525 dec
             deviceMode = TelleLorDeviceMode.DEVICE_MODE_JOYSTICK
         Else
             deviceMode = TelleLorDeviceMode.DEVICE_MODE_HYBRID
@@ -152,7 +155,7 @@ Partial Public Class TelleLor2PKey
         End If
     End Sub
 
-    Public Sub getDeviceConfig()
+    Public Overridable Sub getDeviceConfig()
         GetConfigurationData(TelleLorCMD.CMD_GET_CONFIG2)
         GetConfigurationData(TelleLorCMD.CMD_GET_KEYCODES1)
         GetConfigurationData(TelleLorCMD.CMD_GET_KEYCODES2)
@@ -236,9 +239,9 @@ Partial Public Class TelleLor2PKey
                         showMediaInfo()
                     End If
                     _firstDeviceData = False
-                Case TelleLorCMD.CMD_GET_CONFIG2, TelleLorCMD.CMD_GET_KEYCODES1, TelleLorCMD.CMD_GET_KEYCODES2
-                    ' Any of these three replies ends the GetConfigurationData loop, whichever
-                    ' command was sent.
+                Case TelleLorCMD.CMD_GET_CONFIG2, TelleLorCMD.CMD_GET_KEYCODES1, TelleLorCMD.CMD_GET_KEYCODES2, TelleLorCMD.CMD_GET_SHIFT_KEYCODES1, TelleLorCMD.CMD_GET_SHIFT_KEYCODES2
+                    ' Any of these replies ends the GetConfigurationData loop, whichever command
+                    ' was sent.
                     done = True
                     newdata = telleLor4PDeserializer.deserialize(data)
                     If (data(0) And &H7F) = TelleLorCMD.CMD_GET_CONFIG2 Then
@@ -529,6 +532,7 @@ Partial Public Class TelleLor2PKey
         End If
 
         sendData.POVState(0) = _viewJoystick1.modelObjects._POV.position
+        sendData.mapP1POV2Analog = _viewJoystick1.modelObjects._RemapPOV2Analogs.value
         Dim i As Integer
         'activation to normal mode.
         For i = 0 To 4 - 1
@@ -547,6 +551,7 @@ Partial Public Class TelleLor2PKey
         Next
 
         sendData.POVState(1) = _viewJoystick2.modelObjects._POV.position
+        sendData.mapP2POV2Analog = _viewJoystick2.modelObjects._RemapPOV2Analogs.value
         For i = 0 To 4 - 1
             sendData.buttonJoysActivated(1, i) = _viewJoystick2.POV().activated(i)
         Next
@@ -788,7 +793,7 @@ Partial Public Class TelleLor2PKey
         MsgBox(String.Format(Form1.lenguageDictionary("detectionSuccessText")), vbInformation, String.Format(Form1.lenguageDictionary("detectionSuccessTitle")))
     End Sub
 
-    Private Function writeDeviceConfig(ByVal deviceDesesializedData As TelleLorDeserializeData) As Boolean
+    Protected Overridable Function writeDeviceConfig(ByVal deviceDesesializedData As TelleLorDeserializeData) As Boolean
         Dim result As Boolean = False
 
         Try

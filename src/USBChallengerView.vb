@@ -187,7 +187,7 @@ Public Class USBChallengerView
             'Use existing handle or a temporary handle to retrieve the serial number string.
             If _myDev._myDev.IsOpen Then
                 hidHandle = _myDev._myDev.ReadHandle
-                success = importdll.HidD_GetSerialNumberString(hidHandle, SerialNumber, SerialNumber.Length)
+                success = _myDev._myDev.ReadSerialNumber(SerialNumber)
             Else
                 Dim sa As New importdll.SECURITY_ATTRIBUTES
                 Dim saSize As Integer = Marshal.SizeOf(sa)

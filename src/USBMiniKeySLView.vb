@@ -183,7 +183,7 @@ Public Class USBMiniKeySLView
         Try
             If _myDev._myDev.IsOpen Then
                 readHandle = _myDev._myDev.ReadHandle
-                bRet = Importdll.HidD_GetSerialNumberString(readHandle, arrSn, arrSn.Length)
+                bRet = _myDev._myDev.ReadSerialNumber(arrSn)
             Else
 
                 'Bug in CreateFile requires non zero security attributes structure.

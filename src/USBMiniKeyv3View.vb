@@ -1,13 +1,13 @@
 Imports HidLibrary
 Public Class USBMiniKeyv3View
     Private Const ENDPOINT_DATA_SIZE As Integer = 32
-    Protected Friend _myDev As USBMiniKey
+    Protected Friend _myDev As USBMiniKeySL
     Dim keyCodes As New ArrayList
     ''' <summary>
     ''' Index 29 gives 30 entries. refreshData fills 26 of them, and the view edits only the first
     ''' 13.
     ''' </summary>
-    Protected Friend _keyValues(29) As keyValue2
+    Protected Friend _keyValues(29) As keyValue4
     ''' <summary>
     ''' 255 (&amp;HFF) means no input is the shift button.
     ''' </summary>
@@ -29,7 +29,7 @@ Public Class USBMiniKeyv3View
         Try
             Dim i As Integer
             For i = 0 To _keyValues.Count - 1
-                _keyValues(i) = New keyValue2
+                _keyValues(i) = New keyValue4
             Next
 
 
@@ -59,7 +59,7 @@ Public Class USBMiniKeyv3View
                 objectWatched.CloseDevice()
             End If
         End If
-        _myDev = New USBMiniKey(objectWatched)
+        _myDev = New USBMiniKeySL(objectWatched)
         Me.Visible = True
     End Sub
     Dim done As Boolean = False
@@ -464,7 +464,7 @@ Public Class USBMiniKeyv3View
     End Sub
 
 
-    Public Function keyValues() As keyValue2()
+    Public Function keyValues() As keyValue4()
         keyValues = _keyValues
     End Function
 
@@ -745,12 +745,12 @@ Public Class USBMiniKeyv3View
 
     End Sub
     Private Sub getKeyCodes()
-        Dim newKeyCode As keyValue2
+        Dim newKeyCode As keyValue4
         Dim i As Integer
         ' Every code from 0 to 255 is tried. A code whose keyString is Nothing or empty is left
         ' out. A ComboKeys index is therefore not a key code and must be mapped through keyCodes.
         For i = 0 To 255
-            newKeyCode = New keyValue2
+            newKeyCode = New keyValue4
             newKeyCode.modifierMode = 0
             newKeyCode.keyCode = i
 
@@ -764,7 +764,7 @@ Public Class USBMiniKeyv3View
     Private Sub populateComboBox(ByRef comboBox As ComboBox)
         ' Items are added in keyCodes order. This keeps ComboKeys indices aligned with keyCodes
         ' indices.
-        For Each _keycode As keyValue2 In keyCodes
+        For Each _keycode As keyValue4 In keyCodes
             comboBox.Items.Add(_keycode.keyString)
         Next
     End Sub

@@ -12,7 +12,7 @@ Public Class USBMiniKeyv4View
     ''' This is the size of one HID report. The request buffer and lastDeviceData both use it.
     ''' </summary>
     Const ENDPOINT_DATA_SIZE As Integer = 32
-    Protected Friend _myDev As USBMiniKey
+    Protected Friend _myDev As USBMiniKeySL
     Dim keyCodes As New ArrayList()
     ''' <summary>
     ''' Holds thirty entries. refreshData fills the active flags for two players of thirteen inputs
@@ -67,7 +67,7 @@ Public Class USBMiniKeyv4View
             End If
         End If
 
-        _myDev = New USBMiniKey(objectWatched)
+        _myDev = New USBMiniKeySL(objectWatched)
 
         Visible = True
 
@@ -165,9 +165,9 @@ Public Class USBMiniKeyv4View
         done = True
 
         deviceData = telleLor4PDeserializer.deserialize(data)
-        ' The debounce value comes only from a CONFIG1 reply. It is stored so that Button1 writes
+        ' The debounce value comes only from a CONFIG2 reply. It is stored so that Button1 writes
         ' it back, and it stays 0 until such a reply arrives.
-        If ((data(0) And 127) = TelleLorCMD.CMD_GET_CONFIG1) Then
+        If ((data(0) And 127) = TelleLorCMD.CMD_GET_CONFIG2) Then
             debauncingValue = deviceData.debaucingValue
         End If
         refreshData(deviceData)

@@ -50,7 +50,6 @@ Public Class USBRockItView
             ' are the same key.
             getKeyCodes()
             populateComboBox(ComboKeys)
-            ComboInputs.SelectedIndex = 0
             LblSelectButton.Text = Form1.lenguageDictionary("lblSelectButton")
             Button1.Text = String.Format(Form1.lenguageDictionary("USBMiniKeySaveActualValues"))
             Button2.Text = String.Format(Form1.lenguageDictionary("USBMiniKeyResetFactoryValues"))
@@ -196,7 +195,7 @@ Public Class USBRockItView
 
                 hDevice = _myDev._myDev.ReadHandle
 
-                isRead = HidD_GetSerialNumberString(hDevice, aBuffer, aBuffer.Length)
+                isRead = _myDev._myDev.ReadSerialNumber(aBuffer)
 
             Else
                 Dim lpSecurityAttributes As New SECURITY_ATTRIBUTES

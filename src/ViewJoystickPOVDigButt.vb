@@ -187,7 +187,7 @@ Public Class ViewJoystickPOVDigButt
                     modelObjects()._buttons(j).state = True
                 End If
             Next
-            modelObjects()._POV.set_POV_from_decoded_position(newDeserData.POVState(id))
+            modelObjects()._POV.position = newDeserData.POVState(id)
         End If
 
     End Sub

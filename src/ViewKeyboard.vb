@@ -4,13 +4,13 @@ Public Class ViewKeyboard
     Dim keyCodes As New ArrayList
 
     'con51vertimos control codes en array y unimos con keycodes
-    Protected Friend _keyValues(29) As keyValue2
+    Protected Friend _keyValues(29) As keyValue4
 
     Private Sub ViewKeyboard_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' _keyValues holds 30 entries, one per ComboInputs item in the same order. Each slot needs
-        ' its own keyValue2 before refreshData or any handler writes into it.
+        ' its own keyValue4 before refreshData or any handler writes into it.
         For i As Integer = 0 To _keyValues.Count() - 1
-            _keyValues(i) = New keyValue2
+            _keyValues(i) = New keyValue4
         Next
 
         'Call com patible con decodificador key2string
@@ -30,7 +30,7 @@ Public Class ViewKeyboard
     ''' <summary>
     ''' Returns the array itself, not a copy, so callers see later edits and can change the entries.
     ''' </summary>
-    Public Function keyValues() As keyValue2()
+    Public Function keyValues() As keyValue4()
         Return _keyValues
     End Function
 
@@ -94,10 +94,10 @@ Public Class ViewKeyboard
 
     'crea arraye de keycodes inicials con la cadena de carácteres que se mostrarà en el combobox 
     Private Sub getKeyCodes()
-        Dim raizKeyCode As keyValue2
+        Dim raizKeyCode As keyValue4
         Dim i As Integer
         For i = 0 To 255
-            raizKeyCode = New keyValue2
+            raizKeyCode = New keyValue4
             raizKeyCode.modifierMode = 0
             raizKeyCode.keyCode = i
             ' Only codes that have a display string are kept, so a keyCodes index is not the key
@@ -110,7 +110,7 @@ Public Class ViewKeyboard
     End Sub
 
     Private Sub populateComboBox(ByRef comboBox As ComboBox)
-        For Each k As keyValue2 In keyCodes
+        For Each k As keyValue4 In keyCodes
             comboBox.Items.Add(k.keyString)
         Next
     End Sub

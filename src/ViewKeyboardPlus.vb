@@ -3,10 +3,10 @@ Public Class ViewKeyboardPlus
     Private Sub ViewKeyboard_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim i As Integer
         Try
-            ' Each of the 30 slots gets its own keyValue2 before refreshData or any handler writes
+            ' Each of the 30 slots gets its own keyValue4 before refreshData or any handler writes
             ' its fields.
             For i = 0 To _keyValues.Count - 1
-                _keyValues(i) = New keyValue2
+                _keyValues(i) = New keyValue4
             Next
 
             ' The order matters here. keyCodes must be built before ComboKeys is filled, and both
@@ -27,7 +27,7 @@ Public Class ViewKeyboardPlus
     ''' There are 30 slots in ComboInputs order. Indices 0-14 are player 1 and 15-29 are player 2,
     ''' each as UP, RIGHT, DOWN, LEFT, B1..B11. For example, PLAYER2 B1 is 15 + 4 = 19.
     ''' </summary>
-    Protected Friend _keyValues(29) As keyValue2
+    Protected Friend _keyValues(29) As keyValue4
     ''' <summary>
     ''' This holds the index (0-29) of the single input that acts as the SHIFT button. &amp;HFF
     ''' means no input has that role, and it can never equal a combo index.
@@ -38,7 +38,7 @@ Public Class ViewKeyboardPlus
     ''' This returns the array itself, not a copy. Changes made by the caller show up in this
     ''' control, and the reverse.
     ''' </summary>
-    Public Function keyValues() As keyValue2()
+    Public Function keyValues() As keyValue4()
         Return _keyValues
     End Function
 
@@ -108,11 +108,11 @@ Public Class ViewKeyboardPlus
   
     Private Sub getKeyCodes()
         Dim i As Integer
-        Dim aKeyData As keyValue2
-        ' Only codes 0-255 with a key name from keyValue2 are kept. The position in keyCodes is
+        Dim aKeyData As keyValue4
+        ' Only codes 0-255 with a key name from keyValue4 are kept. The position in keyCodes is
         ' the ComboKeys item index, so both lists must stay in the same order.
         For i = 0 To 255
-            aKeyData = New keyValue2
+            aKeyData = New keyValue4
             aKeyData.modifierMode = 0
             aKeyData.keyCode = i
             ' In a VB string comparison, Nothing also equals an empty string, so codes with an
@@ -124,7 +124,7 @@ Public Class ViewKeyboardPlus
     End Sub
 
     Private Sub populateComboBox(ByRef comboBox As ComboBox)
-        Dim i As keyValue2
+        Dim i As keyValue4
         For Each i In keyCodes
             comboBox.Items.Add(i.keyString)
         Next

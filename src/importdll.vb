@@ -163,6 +163,8 @@ Module importdll
         FILE_SHARE_READ = 1
         FILE_SHARE_WRITE = 2
         FILE_SHARE_DELETE = 4
+        Read = FILE_SHARE_READ
+        Write = FILE_SHARE_WRITE
     End Enum
 
     Public Enum EDeviceMode

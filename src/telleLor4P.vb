@@ -258,6 +258,7 @@ Public Class TelleLor4P
         End If
         'viewJoystick1
         DeviceClass.POVState(0) = _ViewJoystick1.modelObjects._POV.position
+        DeviceClass.mapP1POV2Analog = _ViewJoystick1.modelObjects._RemapPOV2Analogs.value
         ' Button 10 in special mode switches autofire on for the whole player. It is still written
         ' as a normal button in the loop below.
         If _ViewJoystick1.modelObjects._buttons(10).BackgroundMode = buttonModes.special Then DeviceClass.autoFireEnabled(0) = True
@@ -267,6 +268,7 @@ Public Class TelleLor4P
         Next
         'viewJoystick2
         DeviceClass.POVState(1) = _ViewJoystick2.modelObjects._POV.position
+        DeviceClass.mapP2POV2Analog = _ViewJoystick2.modelObjects._RemapPOV2Analogs.value
         If _ViewJoystick2.modelObjects._buttons(10).BackgroundMode = buttonModes.special Then DeviceClass.autoFireEnabled(1) = True
         For i As Integer = 0 To 10
             DeviceClass.buttonLogic(1, i + 4) = _ViewJoystick2.modelObjects._buttons(i).logic

@@ -138,7 +138,7 @@ Public Class telleLor4PDeserializer
                 ReDim returnObj.keycodes(3, 14)
                 Dim j As Integer
                 For j = 0 To 14
-                    returnObj.keycodes(0, j) = New keyValue2
+                    returnObj.keycodes(0, j) = New keyValue4
                     ' Fifteen two-byte pairs (modifier, then key) fill bytes 1-30; button j uses
                     ' bytes 1 + 2j and 2 + 2j.
                     returnObj.keycodes(0, j).modifierMode = data(1 + j * 2)
@@ -151,7 +151,7 @@ Public Class telleLor4PDeserializer
                 ReDim returnObj.keycodes(3, 14)
                 Dim j As Integer
                 For j = 0 To 14
-                    returnObj.keycodes(1, j) = New keyValue2
+                    returnObj.keycodes(1, j) = New keyValue4
                     returnObj.keycodes(1, j).modifierMode = data(1 + j * 2)
                     returnObj.keycodes(1, j).keyCode = data(1 + j * 2 + 1)
                 Next
@@ -162,7 +162,7 @@ Public Class telleLor4PDeserializer
                 ReDim returnObj.keycodes(3, 14)
                 Dim j As Integer
                 For j = 0 To 14
-                    returnObj.keycodes(2, j) = New keyValue2
+                    returnObj.keycodes(2, j) = New keyValue4
                     returnObj.keycodes(2, j).modifierMode = data(1 + j * 2)
                     returnObj.keycodes(2, j).keyCode = data(1 + j * 2 + 1)
                 Next
@@ -173,7 +173,7 @@ Public Class telleLor4PDeserializer
                 ReDim returnObj.keycodes(3, 14)
                 Dim j As Integer
                 For j = 0 To 14
-                    returnObj.keycodes(3, j) = New keyValue2
+                    returnObj.keycodes(3, j) = New keyValue4
                     returnObj.keycodes(3, j).modifierMode = data(1 + j * 2)
                     returnObj.keycodes(3, j).keyCode = data(1 + j * 2 + 1)
                 Next
@@ -187,7 +187,7 @@ Public Class telleLor4PDeserializer
                 ReDim returnObj.keycodes(3, 14)
                 Dim j As Integer
                 For j = 0 To 14
-                    returnObj.keycodes(0, j) = New keyValue2
+                    returnObj.keycodes(0, j) = New keyValue4
                     returnObj.keycodes(0, j).modifierShiftMode = data(1 + j * 2)
                     returnObj.keycodes(0, j).shiftKeyCode = data(1 + j * 2 + 1)
                 Next
@@ -198,7 +198,7 @@ Public Class telleLor4PDeserializer
                 ReDim returnObj.keycodes(3, 14)
                 Dim j As Integer
                 For j = 0 To 14
-                    returnObj.keycodes(1, j) = New keyValue2
+                    returnObj.keycodes(1, j) = New keyValue4
                     returnObj.keycodes(1, j).modifierShiftMode = data(1 + j * 2)
                     returnObj.keycodes(1, j).shiftKeyCode = data(1 + j * 2 + 1)
                 Next
@@ -209,7 +209,7 @@ Public Class telleLor4PDeserializer
                 ReDim returnObj.keycodes(3, 14)
                 Dim j As Integer
                 For j = 0 To 14
-                    returnObj.keycodes(2, j) = New keyValue2
+                    returnObj.keycodes(2, j) = New keyValue4
                     returnObj.keycodes(2, j).modifierShiftMode = data(1 + j * 2)
                     returnObj.keycodes(2, j).shiftKeyCode = data(1 + j * 2 + 1)
                 Next
@@ -220,7 +220,7 @@ Public Class telleLor4PDeserializer
                 ReDim returnObj.keycodes(3, 14)
                 Dim j As Integer
                 For j = 0 To 14
-                    returnObj.keycodes(3, j) = New keyValue2
+                    returnObj.keycodes(3, j) = New keyValue4
                     returnObj.keycodes(3, j).modifierShiftMode = data(1 + j * 2)
                     returnObj.keycodes(3, j).shiftKeyCode = data(1 + j * 2 + 1)
                 Next
