@@ -131,6 +131,7 @@ Public Class TelleLor2PATSAMView
             AddHandler Me.TimerRefresh.Tick, AddressOf Me.TimerRefreshTick
             ' Polls live button state every 50 ms on the UI thread.
             Me.TimerRefresh.Interval = 50
+            Me.TimerRefresh.Start()
         Catch ex As Exception
 
         End Try
@@ -163,8 +164,6 @@ Public Class TelleLor2PATSAMView
             Me.deviceConfig = Me._myDev.devicePuzzle
             Me._firstDeviceData = True
             Call Me.showDeviceCurrentConfig()
-            ' Polling starts only once there is a device to poll.
-            Me.TimerRefresh.Start()
         End If
 
     End Sub

@@ -4,6 +4,7 @@
 ''' </summary>
 Public Module Harness
     Private _host As Form
+    Private ReadOnly _views As New List(Of Object)
 
     ''' <summary>Writes a board file with the given lines into a new STUB_BOARDS folder; returns the file.</summary>
     Public Function WriteBoard(ParamArray lines As String()) As String
@@ -35,12 +36,21 @@ Public Module Harness
             _host = New Form With {.Width = 900, .Height = 700}
             _host.Show()
         End If
+        ' The screens of earlier tests are left as ListDevice leaves a screen, so that their read
+        ' loops stop flooding the message loop.
+        For Each earlier As Object In _views
+            Try
+                If Not earlier.IsDisposed Then earlier.stopRefreshingDevice()
+            Catch ex As Exception
+            End Try
+        Next
+        _views.Clear()
         Dim view As Object = Activator.CreateInstance(viewType)
+        _views.Add(view)
         view.Location = New Point(110, 6)
         view.Parent = _host
         view.BringToFront()
         view.Show()
-        Pump(50)
         view.initialize(HidDevices.GetDevice(devicePath))
         view.startRefreshingDevice(New MediaOptions(Nothing, False, True, True, True))
         Pump(50)
