@@ -55,7 +55,6 @@ Namespace Microsoft.VisualBasic.PowerPacks
         Private _parent As ShapeContainer
         Private _visible As Boolean = True
         Private _enabled As Boolean = True
-        Private _borderColor As Color = Color.Black
         Private _borderWidth As Integer = 1
 
         ''' <summary>Setting it moves the shape into that container, on top of the others.</summary>
@@ -94,15 +93,6 @@ Namespace Microsoft.VisualBasic.PowerPacks
             End Set
         End Property
 
-        Public Property BorderColor() As Color
-            Get
-                Return _borderColor
-            End Get
-            Set(ByVal value As Color)
-                _borderColor = value : Invalidate()
-            End Set
-        End Property
-
         Public Property BorderWidth() As Integer
             Get
                 Return _borderWidth
@@ -128,12 +118,12 @@ Namespace Microsoft.VisualBasic.PowerPacks
             Invalidate()
         End Sub
 
-        Public Sub Invalidate()
+        Protected Sub Invalidate()
             If _parent IsNot Nothing Then _parent.Repaint()
         End Sub
 
         Protected Function BorderPen() As Pen
-            Return New Pen(_borderColor, Math.Max(1, _borderWidth))
+            Return New Pen(Color.Black, Math.Max(1, _borderWidth))
         End Function
 
         Friend MustOverride Sub Draw(ByVal g As Graphics)
@@ -266,10 +256,6 @@ Namespace Microsoft.VisualBasic.PowerPacks
 
         Private _cornerRadius As Integer = 0
 
-        Public Sub New()
-            MyBase.New(0, 0, 75, 23)
-        End Sub
-
         Public Sub New(ByVal left As Integer, ByVal top As Integer, ByVal width As Integer, ByVal height As Integer)
             MyBase.New(left, top, width, height)
         End Sub
@@ -314,9 +300,6 @@ Namespace Microsoft.VisualBasic.PowerPacks
         Inherits Shape
 
         Private _x1, _y1, _x2, _y2 As Integer
-
-        Public Sub New()
-        End Sub
 
         Public Sub New(ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
             _x1 = x1 : _y1 = y1 : _x2 = x2 : _y2 = y2
