@@ -191,9 +191,9 @@ Public Class Form1
 
     Private Sub LoadSettings()
         My.Settings.Reload()
+        LoadLenguageInfo()
         PermitirAudioToolStripMenuItem.Checked = My.Settings.CanPlayAudio
         CheckUpdatesOnStartupToolStripMenuItem.Checked = My.Settings.checkUpdates
-        LoadLenguageInfo()
     End Sub
 
     Private Sub LoadLenguageInfo()

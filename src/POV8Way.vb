@@ -2,7 +2,7 @@ Public Class POV8Way
     Public Event changed()
     Public Event show()
     Public Event hide()
-    Private _position As POVPositions
+    Private _position As POVPositions = POVPositions.invalid
     Private _activated(3) As Boolean
     Public Property position As POVPositions
         Get

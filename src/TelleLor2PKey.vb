@@ -862,9 +862,7 @@ Partial Public Class TelleLor2PKey
         Thread.Sleep(200)
         ' Reading back refreshes the views from what the device now holds, not from the local
         ' defaults.
-        GetConfigurationData(TelleLorCMD.CMD_GET_CONFIG2)
-        GetConfigurationData(TelleLorCMD.CMD_GET_KEYCODES1)
-        GetConfigurationData(TelleLorCMD.CMD_GET_KEYCODES2)
+        getDeviceConfig()
     End Sub
 
     Private Sub showMediaInfo()

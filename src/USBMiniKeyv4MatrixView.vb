@@ -431,7 +431,7 @@ Public Class USBMiniKeyv4MatrixView
         Threading.Thread.Sleep(200)
         GetConfigurationData(TelleLorCMD.CMD_GET_CONFIG2)
         GetConfigurationData(TelleLorCMD.CMD_GET_KEYCODES1)
-        GetConfigurationData(TelleLorCMD.CMD_GET_KEYCODES1)
+        GetConfigurationData(TelleLorCMD.CMD_GET_KEYCODES2)
         GetConfigurationData(TelleLorCMD.CMD_GET_SHIFT_KEYCODES1)
         GetConfigurationData(TelleLorCMD.CMD_GET_SHIFT_KEYCODES2)
     End Sub
@@ -559,7 +559,9 @@ Public Class USBMiniKeyv4MatrixView
             GetConfigurationData(TelleLorCMD.CMD_GET_CONFIG)
             GetConfigurationData(TelleLorCMD.CMD_GET_CONFIG2)
             GetConfigurationData(TelleLorCMD.CMD_GET_KEYCODES1)
+            GetConfigurationData(TelleLorCMD.CMD_GET_KEYCODES2)
             GetConfigurationData(TelleLorCMD.CMD_GET_SHIFT_KEYCODES1)
+            GetConfigurationData(TelleLorCMD.CMD_GET_SHIFT_KEYCODES2)
         Catch ex As Exception
             MsgBox(String.Format(Form1.lenguageDictionary.Item("cantReadKeysText")),
                    MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly,

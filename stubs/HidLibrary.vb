@@ -103,9 +103,12 @@ Namespace HidLibrary
             Return report
         End Function
 
-        ''' <summary>Reads one report on another thread and hands it to the callback.</summary>
+        ''' <summary>Reads one report on another thread and hands it to the callback, unless the device was closed meanwhile.</summary>
         Public Sub ReadReport(callback As ReadReportCallback)
-            Dim reader As New Thread(Sub() callback(ReadReport()))
+            Dim reader As New Thread(Sub()
+                                         Dim report As HidReport = ReadReport()
+                                         If IsOpen Then callback(report)
+                                     End Sub)
             reader.IsBackground = True
             reader.Start()
         End Sub

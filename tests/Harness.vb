@@ -64,9 +64,9 @@ Public Module Harness
         Return CType(forms.GetType().GetProperty("Form1").GetValue(forms), Form1)
     End Function
 
-    ''' <summary>Runs the message loop until the condition holds or five seconds pass.</summary>
-    Public Function WaitFor(condition As Func(Of Boolean)) As Boolean
-        Dim limit As DateTime = DateTime.Now.AddSeconds(5)
+    ''' <summary>Runs the message loop until the condition holds or the seconds pass.</summary>
+    Public Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 5) As Boolean
+        Dim limit As DateTime = DateTime.Now.AddSeconds(seconds)
         While DateTime.Now < limit
             Application.DoEvents()
             If condition() Then Return True

@@ -87,6 +87,22 @@ Public Class MiniKeyViewsTests
     End Sub
 
     <Fact>
+    Public Sub KeyPadReadAgainShowsTheBoardsKeysOfTheSecondHalf()
+        Dim board As String = WriteBoard("path " & KeyPadPath, "vid FFFF", "pid FFB0",
+            "reply 02 = 00 02 20", "reply 04 = 00 04", "reply 06 = 00 06", "reply 08 = 00 08 00 07 00 28", "reply 11 = 00 11", "reply 13 = 00 13")
+        Dim view As Control = OpenView(GetType(USBMiniKeyv4MatrixView), KeyPadPath)
+        Find(Of Button)(view, "ButtonI5").PerformClick()
+        Find(Of ComboBox)(view, "ComboKeys").SelectedItem = "Q"
+        ClearLog(board)
+
+        Find(Of Button)(view, "Button3").PerformClick()
+
+        Assert.Equal("ENTER", Find(Of ComboBox)(view, "ComboKeys").Text)
+        Dim requests As List(Of String) = LogOf(board).Select(Function(l) l.Substring(0, 5)).Distinct().ToList()
+        Assert.Equal({"00 02", "00 04", "00 06", "00 08", "00 11", "00 13"}, requests)
+    End Sub
+
+    <Fact>
     Public Sub MiniSLShowsTheBoardsImageAndSavesIt()
         Dim board As String = WriteBoard("path " & MiniSLPath, "vid FFFF", "pid FFA4", "version 0100", "serial MSL0000000000001",
             "image 0A 0C FF 07 01 00 52 00 4F 00 51 00 50 01 00 04 00 00 2C 02 00 00 1D 00 1B 00 22 00 1E 00 29 00 00 00 00 00 00 00 00 00 3A 00 00 00 00 00 00 00 00 00 00 00 2B 00 13 00 00")

@@ -101,6 +101,9 @@ Public Class PuzzleKeyViewsTests
     Public Sub PuzzlePlusFactoryWritesTheDefaultsAndReadsThemBack()
         Dim board As String = PuzzleBoard("FFF8")
         Dim view As TelleLor2PKey = OpenView(GetType(TelleLorPlus2PKey), DevicePath("FFF8"))
+        Dim keyboard As ViewKeyboardPlus = Find(Of ViewKeyboardPlus)(view, "ViewKeyboardPlus1")
+        Find(Of CheckBox)(keyboard, "CheckShiftMode").Checked = True
+        Find(Of ComboBox)(keyboard, "ComboKeys").SelectedItem = "F5"
         ClearLog(board)
         AnswerBoxes("OK")
         Find(Of Button)(view, "ButtonFactorySettings").PerformClick()
@@ -108,8 +111,9 @@ Public Class PuzzleKeyViewsTests
 
         ' The reads loop until their reply comes, so a request may repeat; each comes once in this order.
         Dim requests As List(Of String) = LogOf(board).Where(Function(l) Not l.StartsWith("00 02 ")).Select(Function(l) l.Substring(0, 5)).Distinct().ToList()
-        Assert.Equal({"00 01", "00 03", "00 05", "00 07", "00 04", "00 06", "00 08"}, requests)
+        Assert.Equal({"00 01", "00 03", "00 05", "00 07", "00 04", "00 06", "00 08", "00 11", "00 13"}, requests)
         Assert.True(Sent(board, "00 01 20 FF FF FF FF FF FF FF FF 31 00 11"))
+        Assert.Equal("F1", Find(Of ComboBox)(keyboard, "ComboKeys").Text)
         view.stopRefreshingDevice()
     End Sub
 

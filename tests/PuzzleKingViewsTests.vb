@@ -58,6 +58,15 @@ Public Class PuzzleKingViewsTests
     End Sub
 
     <Fact>
+    Public Sub AHatFirstReportedUpIsDrawnUp()
+        WriteBoard("path " & KingPath, "vid FFFF", "pid FFF4", KingIdle)
+        Dim view As Control = OpenView(GetType(TelleLor4P), KingPath)
+        Dim hat As ViewPOV8Way = Find(Of ViewJoystickPOVDigButt)(view, "ViewJoystickPOVDigButt").Controls.OfType(Of ViewPOV8Way)().First()
+        Dim knob As Object = GetType(ViewPOV8Way).GetField("POV", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(hat)
+        Assert.True(WaitFor(Function() knob.Top < (hat.Height - ViewPOV8Way.POV_SIZE) / 2))
+    End Sub
+
+    <Fact>
     Public Sub SendWritesMapPOVToAnalogAsTheBoxShows()
         Dim board As String = WriteBoard("path " & PuzzlePath, "vid FFFF", "pid FFF3", PuzzleIdle)
         Dim view As Control = OpenView(GetType(TelleLor2P), PuzzlePath)

@@ -1,0 +1,86 @@
+''' <summary>The main window (the program's default Form1) and its Options menu.</summary>
+Public Class MainWindowTests
+    ''' <summary>
+    ''' Shows the default Form1 as the program starts it, answering its message boxes. The process reads
+    ''' http_proxy once, so it is the update server's port of UpdateCheckTests; with no server there, the
+    ''' update check fails at once.
+    ''' </summary>
+    Private Shared Function ShowMainWindow() As Form1
+        Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:18087")
+        AnswerBoxes("OK")
+        MainForm.Show()
+        Pump(200)
+        AnswerBoxes(Nothing)
+        Return MainForm()
+    End Function
+
+    Private Shared Function CopyBoard(folder As String, name As String) As String
+        Dim file As String = Path.Combine(folder, name)
+        IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "stubs", "boards", name), file)
+        Return file
+    End Function
+
+    <Fact>
+    Public Sub ListsThePluggedBoardsAndOpensTheFirstOnesScreen()
+        Dim folder As String = Path.GetDirectoryName(WriteBoard())
+        Dim miniJoy As String = CopyBoard(folder, "fe01-usb-mini-joy.board")
+        CopyBoard(folder, "ffa1-usb-mini-analog.board")
+        Dim window As Form1 = ShowMainWindow()
+        Try
+            Dim panel As Panel = Find(Of Panel)(window, "PanelDevices")
+            Assert.Equal({"USB Mini Joy v1.01", "USB Mini Analog"}, panel.Controls.Cast(Of RadioButton)().Select(Function(b) b.Text))
+            Assert.True(window.Controls.OfType(Of USBMiniJoyView)().Single().Visible)
+
+            File.Delete(miniJoy)
+            Assert.True(WaitFor(Function() panel.Controls.Count = 1))
+            Assert.True(CType(panel.Controls(0), RadioButton).Checked)
+            Assert.True(window.Controls.OfType(Of USBMiniAnalogView)().Single().Visible)
+
+            For Each board As String In Directory.GetFiles(folder)
+                File.Delete(board)
+            Next
+            Assert.True(WaitFor(Function() Find(Of Label)(window, "LblNoDevices").Visible))
+        Finally
+            window.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OptionsSaveTheirSettings()
+        WriteBoard()
+        Dim window As Form1 = ShowMainWindow()
+        Dim settings As Object = GetType(Form1).Assembly.GetType("TelleLor.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        Dim fileMenu As ToolStripMenuItem = window.Controls.OfType(Of MenuStrip)().Single().Items(0)
+        Dim optionsMenu As ToolStripMenuItem = fileMenu.DropDownItems("OpcionesToolStripMenuItem")
+        Try
+            For Each item As String In {"PermitirAudioToolStripMenuItem", "CheckUpdatesOnStartupToolStripMenuItem"}
+                Dim menuItem As ToolStripMenuItem = optionsMenu.DropDownItems(item)
+                Dim before As Boolean = menuItem.Checked
+                menuItem.PerformClick()
+                settings.Reload()
+                Assert.Equal(Not before, If(item.StartsWith("Permitir"), settings.CanPlayAudio, settings.checkUpdates))
+                menuItem.PerformClick()
+            Next
+        Finally
+            window.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Starts TelleLor.exe as its users do, with no saved settings and a Spanish locale.</summary>
+    <Fact>
+    Public Sub FirstStartWithASpanishLocaleSavesSpanish()
+        Dim home As String = Path.Combine(Path.GetTempPath(), "home-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(home, "tmp"))
+        Dim start As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TelleLor.exe") & """") With {.UseShellExecute = False}
+        start.EnvironmentVariables("HOME") = home
+        start.EnvironmentVariables("TMPDIR") = Path.Combine(home, "tmp")
+        start.EnvironmentVariables("LANG") = "es_ES.UTF-8"
+        start.EnvironmentVariables("http_proxy") = "http://127.0.0.1:9"
+        Dim program As Process = Process.Start(start)
+        Try
+            Assert.True(WaitFor(Function() Directory.GetFiles(home, "user.config", SearchOption.AllDirectories).Any(Function(f) File.ReadAllText(f).Contains("<value>es</value>")), 30))
+        Finally
+            program.Kill()
+        End Try
+    End Sub
+End Class
