@@ -41,7 +41,7 @@ Public Class MainWindowTests
             Next
             Assert.True(WaitFor(Function() Find(Of Label)(window, "LblNoDevices").Visible))
         Finally
-            window.Close()
+            window.Dispose()
         End Try
     End Sub
 
@@ -62,7 +62,7 @@ Public Class MainWindowTests
                 menuItem.PerformClick()
             Next
         Finally
-            window.Close()
+            window.Dispose()
         End Try
     End Sub
 

@@ -24,7 +24,7 @@ Public Class UpdateCheckTests
             Assert.True(mainWindow.Visible)
         Finally
             answerer.Dispose()
-            mainWindow.Close()
+            mainWindow.Dispose()
             server.Kill()
         End Try
     End Sub
