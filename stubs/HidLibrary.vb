@@ -107,7 +107,14 @@ Namespace HidLibrary
         Public Sub ReadReport(callback As ReadReportCallback)
             Dim reader As New Thread(Sub()
                                          Dim report As HidReport = ReadReport()
-                                         If IsOpen Then callback(report)
+                                         If Not IsOpen Then Return
+                                         ' The device can close while the report is being handed over (its screen stopped and
+                                         ' disposed meanwhile); the program's handler then fails here, and that ends on this
+                                         ' read thread, as a closed handle's pending read would, instead of ending the process.
+                                         Try
+                                             callback(report)
+                                         Catch ex As Exception When Not IsOpen
+                                         End Try
                                      End Sub)
             reader.IsBackground = True
             reader.Start()

@@ -1,10 +1,11 @@
+<Assembly: CleanUpAfterEachTest>
+
 ''' <summary>
 ''' Test helpers: board files in a folder of their own (the stand-in bus reads STUB_BOARDS), and
 ''' screens opened as ListDevice opens them, on a shown form, with the message loop pumped.
 ''' </summary>
 Public Module Harness
     Private _host As Form
-    Private ReadOnly _views As New List(Of Object)
 
     ''' <summary>Writes a board file with the given lines into a new STUB_BOARDS folder; returns the file.</summary>
     Public Function WriteBoard(ParamArray lines As String()) As String
@@ -36,17 +37,7 @@ Public Module Harness
             _host = New Form With {.Width = 900, .Height = 700}
             _host.Show()
         End If
-        ' The screens of earlier tests are left as ListDevice leaves a screen, so that their read
-        ' loops stop flooding the message loop.
-        For Each earlier As Object In _views
-            Try
-                If Not earlier.IsDisposed Then earlier.stopRefreshingDevice()
-            Catch ex As Exception
-            End Try
-        Next
-        _views.Clear()
         Dim view As Object = Activator.CreateInstance(viewType)
-        _views.Add(view)
         view.Location = New Point(110, 6)
         view.Parent = _host
         view.BringToFront()
@@ -109,3 +100,35 @@ Public Module Harness
         Return CType(root.Controls.Find(name, True).First(), T)
     End Function
 End Module
+
+''' <summary>
+''' Around every test: afterwards stops and disposes the screens and windows that it showed (with them
+''' the main window's device timer and the screens' read loops) and puts back STUB_BOARDS and the web
+''' proxy, so that no later test sees any of them.
+''' </summary>
+<AttributeUsage(AttributeTargets.Assembly)>
+Public Class CleanUpAfterEachTest
+    Inherits Sdk.BeforeAfterTestAttribute
+
+    Private _boards As String
+    Private _proxy As Net.IWebProxy
+
+    Public Overrides Sub Before(methodUnderTest As Reflection.MethodInfo)
+        _boards = Environment.GetEnvironmentVariable("STUB_BOARDS")
+        _proxy = Net.WebRequest.DefaultWebProxy
+    End Sub
+
+    Public Overrides Sub After(methodUnderTest As Reflection.MethodInfo)
+        For Each window As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            For Each screen As Object In window.Controls.Cast(Of Control)().Where(Function(c) c.GetType().GetMethod("stopRefreshingDevice") IsNot Nothing).ToList()
+                Try
+                    screen.stopRefreshingDevice()
+                Catch ex As Exception
+                End Try
+            Next
+            window.Dispose()
+        Next
+        Environment.SetEnvironmentVariable("STUB_BOARDS", _boards)
+        Net.WebRequest.DefaultWebProxy = _proxy
+    End Sub
+End Class

@@ -1,12 +1,11 @@
 ''' <summary>The main window (the program's default Form1) and its Options menu.</summary>
 Public Class MainWindowTests
     ''' <summary>
-    ''' Shows the default Form1 as the program starts it, answering its message boxes. The process reads
-    ''' http_proxy once, so it is the update server's port of UpdateCheckTests; with no server there, the
-    ''' update check fails at once.
+    ''' Shows the default Form1 as the program starts it, answering its message boxes. With no update
+    ''' server on the proxy's port, the update check fails at once.
     ''' </summary>
     Private Shared Function ShowMainWindow() As Form1
-        Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:18087")
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:9")
         AnswerBoxes("OK")
         MainForm.Show()
         Pump(200)
@@ -26,23 +25,19 @@ Public Class MainWindowTests
         Dim miniJoy As String = CopyBoard(folder, "fe01-usb-mini-joy.board")
         CopyBoard(folder, "ffa1-usb-mini-analog.board")
         Dim window As Form1 = ShowMainWindow()
-        Try
-            Dim panel As Panel = Find(Of Panel)(window, "PanelDevices")
-            Assert.Equal({"USB Mini Joy v1.01", "USB Mini Analog"}, panel.Controls.Cast(Of RadioButton)().Select(Function(b) b.Text))
-            Assert.True(window.Controls.OfType(Of USBMiniJoyView)().Single().Visible)
+        Dim panel As Panel = Find(Of Panel)(window, "PanelDevices")
+        Assert.Equal({"USB Mini Joy v1.01", "USB Mini Analog"}, panel.Controls.Cast(Of RadioButton)().Select(Function(b) b.Text))
+        Assert.True(window.Controls.OfType(Of USBMiniJoyView)().Single().Visible)
 
-            File.Delete(miniJoy)
-            Assert.True(WaitFor(Function() panel.Controls.Count = 1))
-            Assert.True(CType(panel.Controls(0), RadioButton).Checked)
-            Assert.True(window.Controls.OfType(Of USBMiniAnalogView)().Single().Visible)
+        File.Delete(miniJoy)
+        Assert.True(WaitFor(Function() panel.Controls.Count = 1))
+        Assert.True(CType(panel.Controls(0), RadioButton).Checked)
+        Assert.True(window.Controls.OfType(Of USBMiniAnalogView)().Single().Visible)
 
-            For Each board As String In Directory.GetFiles(folder)
-                File.Delete(board)
-            Next
-            Assert.True(WaitFor(Function() Find(Of Label)(window, "LblNoDevices").Visible))
-        Finally
-            window.Dispose()
-        End Try
+        For Each board As String In Directory.GetFiles(folder)
+            File.Delete(board)
+        Next
+        Assert.True(WaitFor(Function() Find(Of Label)(window, "LblNoDevices").Visible))
     End Sub
 
     <Fact>
@@ -52,18 +47,14 @@ Public Class MainWindowTests
         Dim settings As Object = GetType(Form1).Assembly.GetType("TelleLor.My.MySettings").GetProperty("Default").GetValue(Nothing)
         Dim fileMenu As ToolStripMenuItem = window.Controls.OfType(Of MenuStrip)().Single().Items(0)
         Dim optionsMenu As ToolStripMenuItem = fileMenu.DropDownItems("OpcionesToolStripMenuItem")
-        Try
-            For Each item As String In {"PermitirAudioToolStripMenuItem", "CheckUpdatesOnStartupToolStripMenuItem"}
-                Dim menuItem As ToolStripMenuItem = optionsMenu.DropDownItems(item)
-                Dim before As Boolean = menuItem.Checked
-                menuItem.PerformClick()
-                settings.Reload()
-                Assert.Equal(Not before, If(item.StartsWith("Permitir"), settings.CanPlayAudio, settings.checkUpdates))
-                menuItem.PerformClick()
-            Next
-        Finally
-            window.Dispose()
-        End Try
+        For Each item As String In {"PermitirAudioToolStripMenuItem", "CheckUpdatesOnStartupToolStripMenuItem"}
+            Dim menuItem As ToolStripMenuItem = optionsMenu.DropDownItems(item)
+            Dim before As Boolean = menuItem.Checked
+            menuItem.PerformClick()
+            settings.Reload()
+            Assert.Equal(Not before, If(item.StartsWith("Permitir"), settings.CanPlayAudio, settings.checkUpdates))
+            menuItem.PerformClick()
+        Next
     End Sub
 
     ''' <summary>Starts TelleLor.exe as its users do, with no saved settings and a Spanish locale.</summary>

@@ -5,9 +5,8 @@ Public Class UpdateCheckTests
         Dim folder As String = Path.Combine(Path.GetTempPath(), "update-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(folder, "products", "soft"))
         File.WriteAllText(Path.Combine(folder, "products", "soft", "usbpctrev"), "1.0.0.0")
-        Dim server As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "UpdateServer.exe") & """ """ & folder & """ 18087") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        server.StandardOutput.ReadLine()
-        Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:18087")
+        Dim server As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "UpdateServer.exe") & """ """ & folder & """ 0") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://" & server.StandardOutput.ReadLine().Split(" "c).Last())
         Dim boxes As New List(Of String)
         Dim answerer As New Timer With {.Interval = 50, .Enabled = True}
         AddHandler answerer.Tick, Sub()
@@ -16,7 +15,7 @@ Public Class UpdateCheckTests
                                           box.Close()
                                       Next
                                   End Sub
-        Dim mainWindow As New Form1
+        Dim mainWindow As Form1 = MainForm()
         Try
             mainWindow.Show()
             Assert.All(boxes, Sub(caption) Assert.Equal("Lenguage detection", caption))
@@ -24,7 +23,6 @@ Public Class UpdateCheckTests
             Assert.True(mainWindow.Visible)
         Finally
             answerer.Dispose()
-            mainWindow.Dispose()
             server.Kill()
         End Try
     End Sub

@@ -1,14 +1,15 @@
 ' Stand-in, not the real thing: the vendor's update server (www.vendor.example, vendor.example) can't
 ' be had here. This answers as an HTTP proxy on 127.0.0.1 would: requests come with absolute URIs
 ' (GET http://www.vendor.example/products/soft/usbpctrev HTTP/1.1) and are served from FOLDER by
-' path, whatever the host. Each request line is printed.
+' path, whatever the host. The first line printed names the address it listens on (PORT 0 takes a free
+' port); then each request line is printed.
 ' Usage: mono UpdateServer.exe FOLDER PORT, then start the program with http_proxy=http://127.0.0.1:PORT
 
 Module UpdateServer
     Sub Main(args As String())
         Dim listener As New System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, CInt(args(1)))
         listener.Start()
-        Console.WriteLine("Serving " & args(0) & " on 127.0.0.1:" & args(1))
+        Console.WriteLine("Serving " & args(0) & " on " & listener.LocalEndpoint.ToString())
         Do
             Using client As System.Net.Sockets.TcpClient = listener.AcceptTcpClient()
                 Dim stream As System.Net.Sockets.NetworkStream = client.GetStream()
