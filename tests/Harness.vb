@@ -17,6 +17,34 @@ Public Module Harness
         Return file
     End Function
 
+    ''' <summary>Copies a sample board of stubs/boards into the folder; returns the copy.</summary>
+    Public Function CopyBoard(folder As String, name As String) As String
+        Dim file As String = Path.Combine(folder, name)
+        IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "stubs", "boards", name), file)
+        Return file
+    End Function
+
+    ''' <summary>
+    ''' Starts TelleLor.exe as its users do, with its settings under home and a TMPDIR (the one-instance
+    ''' lock) of its own, and the given environment names and values.
+    ''' </summary>
+    Public Function StartProgram(home As String, ParamArray namesAndValues As String()) As Process
+        Dim tmp As String = Path.Combine(home, "tmp-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(tmp)
+        Dim start As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TelleLor.exe") & """") With {.UseShellExecute = False}
+        start.EnvironmentVariables("HOME") = home
+        start.EnvironmentVariables("TMPDIR") = tmp
+        For i As Integer = 0 To namesAndValues.Length - 1 Step 2
+            start.EnvironmentVariables(namesAndValues(i)) = namesAndValues(i + 1)
+        Next
+        Return Process.Start(start)
+    End Function
+
+    ''' <summary>Whether a program started with this home has saved a setting with this value.</summary>
+    Public Function SavedSetting(home As String, value As String) As Boolean
+        Return Directory.Exists(home) AndAlso Directory.GetFiles(home, "user.config", SearchOption.AllDirectories).Any(Function(f) File.ReadAllText(f).Contains("<value>" & value & "</value>"))
+    End Function
+
     ''' <summary>The board's log lines, without their kind.</summary>
     Public Function LogOf(boardFile As String) As List(Of String)
         If Not IO.File.Exists(boardFile & ".log") Then Return New List(Of String)

@@ -13,12 +13,6 @@ Public Class MainWindowTests
         Return MainForm()
     End Function
 
-    Private Shared Function CopyBoard(folder As String, name As String) As String
-        Dim file As String = Path.Combine(folder, name)
-        IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "stubs", "boards", name), file)
-        Return file
-    End Function
-
     <Fact>
     Public Sub ListsThePluggedBoardsAndOpensTheFirstOnesScreen()
         Dim folder As String = Path.GetDirectoryName(WriteBoard())
@@ -61,15 +55,9 @@ Public Class MainWindowTests
     <Fact>
     Public Sub FirstStartWithASpanishLocaleSavesSpanish()
         Dim home As String = Path.Combine(Path.GetTempPath(), "home-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(Path.Combine(home, "tmp"))
-        Dim start As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TelleLor.exe") & """") With {.UseShellExecute = False}
-        start.EnvironmentVariables("HOME") = home
-        start.EnvironmentVariables("TMPDIR") = Path.Combine(home, "tmp")
-        start.EnvironmentVariables("LANG") = "es_ES.UTF-8"
-        start.EnvironmentVariables("http_proxy") = "http://127.0.0.1:9"
-        Dim program As Process = Process.Start(start)
+        Dim program As Process = StartProgram(home, "LANG", "es_ES.UTF-8", "http_proxy", "http://127.0.0.1:9")
         Try
-            Assert.True(WaitFor(Function() Directory.GetFiles(home, "user.config", SearchOption.AllDirectories).Any(Function(f) File.ReadAllText(f).Contains("<value>es</value>")), 30))
+            Assert.True(WaitFor(Function() SavedSetting(home, "es"), 30))
         Finally
             program.Kill()
         End Try

@@ -1,28 +1,27 @@
 Public Class UpdateCheckTests
-    ''' <summary>Needs UpdateServer.exe (stubs/UpdateServer) beside the tests.</summary>
+    ''' <summary>
+    ''' Starts TelleLor.exe twice as its users do, the update server stand-in (UpdateServer.exe, beside the
+    ''' tests) as its proxy: the first start asks for the language, the second checks for updates. A
+    ''' question or an error box there would stop the start before the board is opened.
+    ''' </summary>
     <Fact>
     Public Sub ServingTheProgramsOwnVersionAsksNothingAndGoesOnToTheMainWindow()
         Dim folder As String = Path.Combine(Path.GetTempPath(), "update-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(folder, "products", "soft"))
         File.WriteAllText(Path.Combine(folder, "products", "soft", "usbpctrev"), "1.0.0.0")
         Dim server As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "UpdateServer.exe") & """ """ & folder & """ 0") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://" & server.StandardOutput.ReadLine().Split(" "c).Last())
-        Dim boxes As New List(Of String)
-        Dim answerer As New Timer With {.Interval = 50, .Enabled = True}
-        AddHandler answerer.Tick, Sub()
-                                      For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name.Contains("MessageBox")).ToList()
-                                          boxes.Add(box.Text)
-                                          box.Close()
-                                      Next
-                                  End Sub
-        Dim mainWindow As Form1 = MainForm()
+        Dim proxy As String = "http://" & server.StandardOutput.ReadLine().Split(" "c).Last()
+        Dim board As String = CopyBoard(Path.GetDirectoryName(WriteBoard()), "fe01-usb-mini-joy.board")
+        Dim home As String = Path.Combine(Path.GetTempPath(), "home-" & Guid.NewGuid().ToString("N"))
+        Dim program As Process = StartProgram(home, "LANG", "en_US.UTF-8", "http_proxy", proxy)
         Try
-            mainWindow.Show()
-            Assert.All(boxes, Sub(caption) Assert.Equal("Lenguage detection", caption))
+            Assert.True(WaitFor(Function() SavedSetting(home, "en-US"), 30))
+            program.Kill()
+            program = StartProgram(home, "LANG", "en_US.UTF-8", "http_proxy", proxy)
             Assert.Equal("GET http://www.vendor.example/products/soft/usbpctrev HTTP/1.1", server.StandardOutput.ReadLine())
-            Assert.True(mainWindow.Visible)
+            Assert.True(WaitFor(Function() LogOf(board).Any(), 30))
         Finally
-            answerer.Dispose()
+            program.Kill()
             server.Kill()
         End Try
     End Sub
