@@ -36,10 +36,8 @@ Public Class DaytonaUSB
             _mode = aReportHid.Data(1)
 
         Catch ex As Exception
-            'do nothing
+            Return False
         End Try
-        ' Exceptions are caught above, so True is also returned when opening, writing or reading
-        ' throws.
         Return True
     End Function
 
@@ -60,6 +58,7 @@ Public Class DaytonaUSB
                 Return False
             End If
         Catch ex As Exception
+            Return False
         End Try
         Return True
     End Function

@@ -279,7 +279,7 @@ Public Class Form1
         Dim palabra As String = URLFileGet.getString("http://www.vendor.example/products/soft/usbpctrev")
         parties = palabra.Split(".")
         viewPoints = Application.ProductVersion.Split(".")
-        For i = 0 To viewPoints.Length - 1
+        For i = 0 To Math.Min(viewPoints.Length, parties.Length) - 1
             If Convert.ToInt32(parties(i)) > Convert.ToInt32(viewPoints(i)) Then
                 Dim entireMessage As String = String.Format(lenguageDictionary("newVersionFound")) + " (" + String.Join(".", parties) + "). " + String.Format(lenguageDictionary("wantToUpdate"))
                 If (MsgBox(entireMessage, MsgBoxStyle.YesNo) = MsgBoxResult.Yes) Then
@@ -300,6 +300,7 @@ Public Class Form1
                 End If
                 Exit For
             End If
+            If Convert.ToInt32(parties(i)) < Convert.ToInt32(viewPoints(i)) Then Exit For
         Next
         Me.Show()
     End Sub

@@ -200,7 +200,11 @@ Public Class ListDevice : Implements INotifyPropertyChanged
         End Try
 
         _viewModel.initialize(HidDevices.GetDevice(devicePath))
-        _viewModel.startRefreshingDevice(New MediaOptions(Nothing, False, True, True, True))
+        If My.Settings.CanPlayAudio Then
+            _viewModel.startRefreshingDevice(New MediaOptions(b, True, True, True, True))
+        Else
+            _viewModel.startRefreshingDevice(New MediaOptions(Nothing, False, True, True, True))
+        End If
     End Sub
 
     ''' <summary>

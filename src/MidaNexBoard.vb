@@ -115,6 +115,7 @@ Public Class MidaNexBoard
             _disabled_values(6) = aHidData.Data(9)
             _disabled_values(7) = aHidData.Data(10)
         Catch ex As Exception
+            Return False
         End Try
 
         Return True
@@ -142,6 +143,7 @@ Public Class MidaNexBoard
             messageBuffer(11) = &HA1 'the save command
             If _myDev.Write(messageBuffer) = False Then Return False
         Catch ex As Exception
+            Return False
         End Try
 
         Return True
@@ -191,6 +193,7 @@ Public Class MidaNexBoard
             messageBuffer(3) = aMode
             If _myDev.Write(messageBuffer) = False Then Return False
         Catch ex As Exception
+            Return False
         End Try
 
         Return True

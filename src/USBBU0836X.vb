@@ -88,7 +88,7 @@ Public Class USBBU0836X
             _disabled_values(6) = data.Data(9)
             _disabled_values(7) = data.Data(10)
         Catch ex As Exception
-
+            Return False
         End Try
         Return True
     End Function
@@ -117,6 +117,7 @@ Public Class USBBU0836X
                 Return False
             End If
         Catch ex As Exception
+            Return False
         End Try
         Return True
     End Function

@@ -56,6 +56,7 @@ Public Class USBMaximum
             _ROT_ENC_MAX_ACCUM_COUNT = hidData.Data(7)
 
         Catch ex As Exception
+            Return False
         End Try
         Return True
     End Function
@@ -88,6 +89,7 @@ Public Class USBMaximum
             If Not _myDev.Write(arr) Then Return False
 
         Catch ex As Exception
+            Return False
         End Try
         Return True
 
@@ -186,7 +188,7 @@ Public Class USBMaximum
             _disabled_values(7) = hidData.Data(10)
 
         Catch ex As Exception
-
+            Return False
         End Try
         Return True
     End Function
@@ -220,7 +222,7 @@ Public Class USBMaximum
             If Not _myDev.Write(arr) Then Return False
 
         Catch ex As Exception
-
+            Return False
         End Try
         Return True
     End Function
@@ -282,6 +284,7 @@ Public Class USBMaximum
             If Not _myDev.Write(arr) Then Return False
 
         Catch ex As Exception
+            Return False
         End Try
         Return True
     End Function
@@ -290,7 +293,7 @@ Public Class USBMaximum
     ''' bytes 30 to 32.
     ''' </summary>
     Public Function readBoardConfig() As Boolean
-        If IsNothing(_myDev) Then Return True
+        If IsNothing(_myDev) Then Return False
         Try
 
             Dim hidData As HidDeviceData
@@ -358,6 +361,7 @@ Public Class USBMaximum
             If Not _myDev.Write(arr) Then Return False
 
         Catch ex As Exception
+            Return False
         End Try
         Return True
     End Function
@@ -446,6 +450,7 @@ Public Class USBMaximum4
             _ROT_ENC_MAX_ACCUM_COUNT = hidData.Data(7)
 
         Catch ex As Exception
+            Return False
         End Try
         Return True
     End Function
@@ -474,6 +479,7 @@ Public Class USBMaximum4
             If Not _myDev.Write(arr) Then Return False
 
         Catch ex As Exception
+            Return False
         End Try
         Return True
 
@@ -557,7 +563,7 @@ Public Class USBMaximum4
             _disabled_values(7) = hidData.Data(10)
 
         Catch ex As Exception
-
+            Return False
         End Try
         Return True
     End Function
@@ -587,7 +593,7 @@ Public Class USBMaximum4
             If Not _myDev.Write(arr) Then Return False
 
         Catch ex As Exception
-
+            Return False
         End Try
         Return True
     End Function
@@ -648,11 +654,12 @@ Public Class USBMaximum4
             If Not _myDev.Write(arr) Then Return False
 
         Catch ex As Exception
+            Return False
         End Try
         Return True
     End Function
     Public Function readBoardConfig() As Boolean
-        If IsNothing(_myDev) Then Return True
+        If IsNothing(_myDev) Then Return False
         Try
 
             Dim hidData As HidDeviceData
@@ -710,6 +717,7 @@ Public Class USBMaximum4
             If Not _myDev.Write(arr) Then Return False
 
         Catch ex As Exception
+            Return False
         End Try
         Return True
     End Function
@@ -757,7 +765,7 @@ Public Class USBMaximum4
             Next
 
         Catch ex As Exception
-
+            Return False
         End Try
         Return True
     End Function
@@ -788,7 +796,7 @@ Public Class USBMaximum4
 
 
         Catch ex As Exception
-
+            Return False
         End Try
         Return True
     End Function

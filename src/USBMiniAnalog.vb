@@ -90,7 +90,7 @@ Public Class USBMiniAnalog
             _disabled_values(6) = data.Data(9)
             _disabled_values(7) = data.Data(10)
         Catch ex As Exception
-
+            Return False
         End Try
         Return True
     End Function
@@ -116,7 +116,7 @@ Public Class USBMiniAnalog
             b(11) = &HA1 ' Mark the end of the cofiguration
             If Not _myDev.Write(b) Then Return False
         Catch ex As Exception
-
+            Return False
         End Try
         Return True
     End Function

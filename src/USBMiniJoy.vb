@@ -52,6 +52,7 @@ Public Class USBMiniJoy
             _ROT_ENC_ANTIBOUNDS = response.Data(6)
             _ROT_ENC_MAX_ACCUM_COUNT = response.Data(7)
         Catch ex As Exception
+            Return False
         End Try
         Return True
     End Function
@@ -84,6 +85,7 @@ Public Class USBMiniJoy
                 Return False
             End If
         Catch ex As Exception
+            Return False
         End Try
         Return True
     End Function

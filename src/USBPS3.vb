@@ -125,7 +125,7 @@ Public Class USBPS3
 			_disabled_values(7) = receiveData.Data(10)
 
 		Catch ex As Exception
-
+			Return False
 		End Try
 
 		Return True
@@ -163,7 +163,7 @@ Public Class USBPS3
 			_povMapping = (receiveData.Data(3) And &HC) / 4
 
 		Catch ex As Exception
-
+			Return False
 		End Try
 
 		Return True
@@ -192,7 +192,7 @@ Public Class USBPS3
 			End If
 
 		Catch ex As Exception
-
+			Return False
 		End Try
 
 		Return True
@@ -225,7 +225,7 @@ Public Class USBPS3
 			End If
 
 		Catch ex As Exception
-
+			Return False
 		End Try
 
 		Return True

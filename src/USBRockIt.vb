@@ -49,6 +49,7 @@ Public Class USBRockIt
                 _keyValues(i) = New keyValue(repDat.Data(3), repDat.Data(4))
             Next
         Catch ex As Exception
+            Return False
         End Try
         Return True
     End Function
@@ -68,7 +69,7 @@ Public Class USBRockIt
             If Not _myDev.Write(toWrite) Then Return False
 
         Catch ex As Exception
-
+            Return False
         End Try
         Return True
 

@@ -35,6 +35,22 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub ABoardOpensWithTheSavedAudioSetting()
+        CopyBoard(Path.GetDirectoryName(WriteBoard()), "fe01-usb-mini-joy.board")
+        Dim settings As Object = GetType(Form1).Assembly.GetType("TelleLor.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        settings.CanPlayAudio = True
+        settings.Save()
+        Try
+            Dim view As USBMiniJoyView = ShowMainWindow().Controls.OfType(Of USBMiniJoyView)().Single()
+            Dim options As MediaOptions = GetType(USBMiniJoyView).GetField("_artWorkOptions", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(view)
+            Assert.True(options.canPlayAudio)
+        Finally
+            settings.CanPlayAudio = False
+            settings.Save()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub OptionsSaveTheirSettings()
         WriteBoard()
         Dim window As Form1 = ShowMainWindow()
