@@ -81,7 +81,7 @@ Public Class USBMiniKeySL
 
             Next
         Catch ex As Exception
-            Dim a = ex
+            Return False
         End Try
 
 
@@ -111,7 +111,7 @@ Public Class USBMiniKeySL
 
             If Not _myDev.Write(Buffer) Then Return False
         Catch ex As Exception
-            Dim a = ex
+            Return False
         End Try
         Return True
     End Function

@@ -84,8 +84,9 @@ Public Class USBMiniKeyv3View
             Output = _myDev._myDev.ReadReport(100)
             ReceivedData(Output)
         Next
-        ' i reaches 100 only when all passes ran out without an Exit For.
-        If i >= 100 Then
+        ' done stays False only when no pass got a matching reply, even one received in the last
+        ' pass.
+        If Not done Then
             MsgBox("Error reading device information")
         End If
     End Sub

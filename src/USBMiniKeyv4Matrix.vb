@@ -65,8 +65,12 @@ Public Class USBMiniKeyv4Matrix
                 If Not (deviceData.Status = 0) Then
                     Return False 'Failed Read
                 End If
+                ' The reply carries the modifier in byte 3 and the key code in byte 4, the same
+                ' places writeKey uses.
+                _keyValues(i) = New keyValue(deviceData.Data(3), deviceData.Data(4))
             Next
         Catch ex As Exception
+            Return False
         End Try
         Return True
     End Function
@@ -95,6 +99,7 @@ Public Class USBMiniKeyv4Matrix
                 Return False 'Failed Write
             End If
         Catch ex As Exception
+            Return False
         End Try
         Return True
     End Function

@@ -114,8 +114,8 @@ Public Class USBMiniKeyv4MatrixView
             ReceivedData(rd)
         Next x
 
-        ' Exit For leaves x below 100. Running every round leaves it at exactly 100.
-        If x >= 100 Then
+        ' done stays False only when no round got a reply, even one received in the last round.
+        If Not done Then
             MsgBox("Error reading device information")
         End If
 
@@ -429,6 +429,7 @@ Public Class USBMiniKeyv4MatrixView
 
         ' 200 ms pause between the last write and the first read.
         Threading.Thread.Sleep(200)
+        GetConfigurationData(TelleLorCMD.CMD_GET_CONFIG)
         GetConfigurationData(TelleLorCMD.CMD_GET_CONFIG2)
         GetConfigurationData(TelleLorCMD.CMD_GET_KEYCODES1)
         GetConfigurationData(TelleLorCMD.CMD_GET_KEYCODES2)

@@ -101,7 +101,7 @@ Public Class USBMiniKeyv4View
             tries += 1
         End While
 
-        If tries >= 100 Then
+        If Not done Then
             MsgBox("Error reading device information")
         End If
 

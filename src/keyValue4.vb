@@ -144,7 +144,7 @@ Public Class keyValue4
             If _keyCode = &H2F Then Return "[{"
             If _keyCode = &H30 Then Return "]}"
             If _keyCode = &H31 Then Return "\|"
-            If _keyCode = &H32 Then Return "[{"
+            If _keyCode = &H32 Then Return "#~"
             If _keyCode = &H33 Then Return ";:"
             If _keyCode = &H34 Then Return "'"""
             If _keyCode = &H35 Then Return "`~"

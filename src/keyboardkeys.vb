@@ -68,7 +68,7 @@ Public Class keyboardkeys
         keycodelist.Add(47, "[{")
         keycodelist.Add(48, "]}")
         keycodelist.Add(49, "\|")
-        keycodelist.Add(50, "[{")
+        keycodelist.Add(50, "#~")
         keycodelist.Add(51, ";:")
         keycodelist.Add(52, "'" & Chr(34))
         keycodelist.Add(53, "`~")
