@@ -40,7 +40,7 @@ Public Class USBChallengerView
     ''' </summary>
     Dim config(12) As Byte
 
-    Public Shared MyUsbDevice As UsbDevice
+    Public MyUsbDevice As UsbDevice
 
     Public Delegate Sub SetViewDeviceData(ByVal data() As Byte)
 
@@ -164,18 +164,19 @@ Public Class USBChallengerView
                 ' The LibUsb device must match the HID device on VID, PID and serial. With several
                 ' identical boards attached, this picks the one behind this view's HID handle.
                 If device.UsbRegistryInfo.Vid = _myDev._myDev.Attributes.VendorId And device.UsbRegistryInfo.Pid = _myDev._myDev.Attributes.ProductId And String.Compare(device.Info.SerialString, sn) = 0 Then
-                    ' MyUsbDevice is Shared, so every instance of this view uses whichever device
-                    ' was found last.
-                    USBChallengerView.MyUsbDevice = device
-                    _myDev._myDevWrapped = USBChallengerView.MyUsbDevice
+                    ' Each instance of this view keeps the device of its own board.
+                    MyUsbDevice = device
+                    _myDev._myDevWrapped = MyUsbDevice
                     Exit For
+                Else
+                    device.Close()
                 End If
             End If
         Next
 
         ' If no device matched and LibUSBInstallFilter returns True, End stops the whole
         ' application, not just this view.
-        If IsNothing(USBChallengerView.MyUsbDevice) AndAlso libusb0.LibUSBInstallFilter("VID_FFFF.PID_FFC1.REV_0100") Then End
+        If IsNothing(MyUsbDevice) AndAlso libusb0.LibUSBInstallFilter("VID_FFFF.PID_FFC1.REV_0100") Then End
     End Sub
 
     Public Function ReadSerialNumber(ByRef sn() As Byte) As Boolean
@@ -207,6 +208,7 @@ Public Class USBChallengerView
                                        sapointer, importdll.ECreationDisposition.OPEN_EXISTING,
                                        flags,
                                        IntPtr.Zero)
+                Marshal.FreeCoTaskMem(sapointer)
 
                 success = importdll.HidD_GetSerialNumberString(hFile, SerialNumber, SerialNumber.Length)
 
@@ -221,11 +223,10 @@ Public Class USBChallengerView
         Finally
             If hidHandle <> IntPtr.Zero Then
                 'The handle was not obtained by this class.
+                'The application using the HidDevice object obtained the device handle, so it is
+                'not closed here.
                 If Environment.OSVersion.Version.Major > 5 Then
-                    'The application using the HidDevice object obtained the device handle.
                     importdll.CancelIoEx(hidHandle, IntPtr.Zero)
-                Else
-                    importdll.CloseHandle(hidHandle)
                 End If
             End If
 
@@ -250,6 +251,8 @@ Public Class USBChallengerView
             _myDev._myDev.OpenDevice()
         End If
         getDeviceWrapped()
+        ' Without a LibUsb device nothing can be read, so the view stays empty.
+        If IsNothing(MyUsbDevice) Then : Exit Sub : End If
         ReadConfigurationData()
         _firstDeviceData = True
         showDeviceCurrentInfo()
@@ -434,7 +437,8 @@ Public Class USBChallengerView
         Select Case MsgBox(String.Format(Form1.lenguageDictionary.Item("resetToFactorySettingAreYouShureText")), MsgBoxStyle.Critical + MsgBoxStyle.OkCancel + MsgBoxStyle.Question, String.Format(Form1.lenguageDictionary.Item("resetToFactorySettingAreYouShureTitle")))
             Case MsgBoxResult.Cancel : Exit Sub
             Case Else
-                If IsNothing(_myDev._myDev) Then : Exit Sub : End If
+                ' Without the LibUsb device, nothing is reset.
+                If IsNothing(_myDev._myDevWrapped) Then : Exit Sub : End If
                 SetConfigurationToDefault()
                 WriteConfigurationData()
                 ' The device gets 200 ms after the last request before the defaults are read back

@@ -75,10 +75,10 @@ Public Class USBMiniKeySLView
     End Sub
 
     ''' <summary>
-    ''' Shared means every instance of this view uses the same libusb handle. ReadConfigurationData
+    ''' Each instance of this view keeps the libusb handle of its own board. ReadConfigurationData
     ''' and WriteConfigurationData need it to be set by getDeviceWrapped first.
     ''' </summary>
-    Public Shared MyUsbDevice As LibUsbDotNet.UsbDevice
+    Public MyUsbDevice As LibUsbDotNet.UsbDevice
 
     Public Sub ReadConfigurationData()
 
@@ -160,6 +160,8 @@ Public Class USBMiniKeySLView
                     MyUsbDevice = selectedDev
                     _myDev._myDevWrapped = MyUsbDevice
                     Exit For
+                Else
+                    selectedDev.Close()
                 End If
 
             End If
@@ -199,6 +201,7 @@ Public Class USBMiniKeySLView
                     Importdll.EFileAccess.NONE,
                     Importdll.EFileShare.FILE_SHARE_READ Or Importdll.EFileShare.FILE_SHARE_WRITE,
                     lpSec, Importdll.ECreationDisposition.OPEN_EXISTING, kk, Nothing)
+                Marshal.FreeCoTaskMem(lpSec)
                 bRet = Importdll.HidD_GetSerialNumberString(writeHandle, arrSn, arrSn.Length)
             End If
             sn = arrSn
@@ -208,13 +211,11 @@ Public Class USBMiniKeySLView
             Throw New Exception(
                 String.Format("Error accessing HID device '{0}'.", _myDev._myDev.DevicePath), ex)
         Finally
-            ' readHandle belongs to the open HidDevice. From Windows Vista on (major version above
-            ' 5), only its pending I/O is cancelled.
+            ' readHandle belongs to the open HidDevice, so it is never closed here. From Windows
+            ' Vista on (major version above 5), its pending I/O is cancelled.
             If readHandle <> IntPtr.Zero Then
                 If System.Environment.OSVersion.Version.Major > 5 Then
                     Importdll.CancelIoEx(readHandle, IntPtr.Zero)
-                Else
-                    Importdll.CloseHandle(readHandle)
                 End If
 
             End If
@@ -240,6 +241,10 @@ Public Class USBMiniKeySLView
 
         ' This must run before ReadConfigurationData, which uses MyUsbDevice without a null check.
         getDeviceWrapped()
+        ' Without a libusb handle nothing can be read, so the view stays empty.
+        If IsNothing(MyUsbDevice) Then
+            Return
+        End If
 
         ReadConfigurationData()
         _firstDeviceData = True
@@ -339,7 +344,8 @@ Public Class USBMiniKeySLView
             Return
         End If
 
-        If IsNothing(_myDev._myDev) Then
+        ' Without a libusb handle nothing can be written, so the reset does nothing.
+        If IsNothing(_myDev._myDevWrapped) Then
             Return
         End If
         SetConfigurationToDefault()

@@ -6,10 +6,10 @@ Imports LibUsbDotNet.Main
 Public Class USBRockItView
 
     ''' <summary>
-    ''' Shared, so every instance of this view uses the same LibUsb device. getDeviceWrapped sets it
-    ''' and all config transfers go through it.
+    ''' The LibUsb device of this view's own board. getDeviceWrapped sets it and all config
+    ''' transfers go through it.
     ''' </summary>
-    Public Shared MyUsbDevice As UsbDevice
+    Public MyUsbDevice As UsbDevice
     Protected Friend _myDev As USBRockIt
     Private keyCodes As New ArrayList
     ''' <summary>
@@ -164,6 +164,8 @@ Public Class USBRockItView
                     MyUsbDevice = deviceWrapped
                     _myDev._myDevWrapped = MyUsbDevice
                     Exit For
+                Else
+                    deviceWrapped.Close()
                 End If
             End If
         Next
@@ -214,6 +216,7 @@ Public Class USBRockItView
                 safeFileHande = CreateFile(_myDev._myDev.DevicePath, EFileAccess.NONE,
                     EFileShare.Read + EFileShare.Write, lpSecurityAttributesPtr, ECreationDisposition.OPEN_EXISTING,
                     dwFlagsAndAttributes, IntPtr.Zero)
+                Marshal.FreeCoTaskMem(lpSecurityAttributesPtr)
 
                 isRead = HidD_GetSerialNumberString(safeFileHande, aBuffer, aBuffer.Length)
 
@@ -227,15 +230,12 @@ Public Class USBRockItView
                 "Error accessing HID device '{0}'.",
                 _myDev._myDev.DevicePath), ex)
         Finally
-            ' hDevice is non-zero only in the borrowed-handle branch. On Windows versions above 5
-            ' its pending I/O is cancelled, and on older ones it is closed.
+            ' hDevice is non-zero only in the borrowed-handle branch. It belongs to the HidDevice,
+            ' so it is never closed here; on Windows versions above 5 its pending I/O is cancelled.
             If hDevice <> IntPtr.Zero Then
                 If Environment.OSVersion.Version.Major > 5 Then
                     ' Vista and later
                     CancelIoEx(hDevice, IntPtr.Zero)
-                Else
-                    ' 2000/XP
-                    CloseHandle(hDevice)
                 End If
             End If
             If Not IsNothing(safeFileHande) Then
@@ -259,6 +259,10 @@ Public Class USBRockItView
         End If
 
         getDeviceWrapped()
+        ' Without a LibUsb handle nothing can be read, so the view stays empty.
+        If IsNothing(MyUsbDevice) Then
+            Exit Sub
+        End If
 
         ReadConfigurationData()
         _firstDeviceData = True
@@ -365,7 +369,8 @@ Public Class USBRockItView
             Exit Sub
         End If
 
-        If IsNothing(_myDev._myDev) Then
+        ' Without a LibUsb handle nothing is written.
+        If IsNothing(_myDev._myDevWrapped) Then
             Exit Sub
         End If
 

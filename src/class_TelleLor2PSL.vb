@@ -44,7 +44,7 @@ Public Class TelleLor2PSL
         ' DeserializeConfigurationData expects. Each byte takes a separate control transfer.
         Dim cdata(156) As Byte
         Dim address As Short
-        Dim configbyte As Byte
+        Dim configbyte As Byte?
         For address = 0 To cdata.Length - 1
             configbyte = Me.ReadConfigurationByte(address)
             If IsNothing(configbyte) Then Return Nothing
@@ -192,7 +192,7 @@ Public Class TelleLor2PSL
         Return cdata
     End Function
 
-    Public Function ReadConfigurationByte(ByVal address As Short) As Byte
+    Public Function ReadConfigurationByte(ByVal address As Short) As Byte?
         Dim cdata(8) As Byte
         Dim packet As UsbSetupPacket
         ' This is a vendor device-to-host request &H90, with the configuration address in wIndex.
@@ -203,8 +203,7 @@ Public Class TelleLor2PSL
         Dim TransOK = Me._myDevWrapped.ControlTransfer(packet, cdata, 1, ActualLengthTransfered)
         If TransOK = False Then
             MsgBox("Error reading device information")
-            ' For a Byte function Nothing converts to 0, so after the message box the caller
-            ' receives 0, the same as a stored zero.
+            ' Nothing tells the caller that no byte was read, unlike a stored zero.
             Return Nothing
         End If
         Return cdata(0)

@@ -60,14 +60,14 @@ Module libusb0
     Public Structure UsbDeviceDescriptor
         Dim bLength As Byte
         Dim bDescriptorStructure As Byte
-        Dim bcdUSB As Integer
+        Dim bcdUSB As UShort
         Dim bDeviceClass As Byte
         Dim bDeviceSubClass As Byte
         Dim bDeviceProtocol As Byte
         Dim bMaxPacketSize0 As Byte
-        Dim idVendor As Integer
-        Dim idProduct As Integer
-        Dim bcdDevice As Integer
+        Dim idVendor As UShort
+        Dim idProduct As UShort
+        Dim bcdDevice As UShort
         Dim iManufacturer As Byte
         Dim iProduct As Byte
         Dim iSerialNumber As Byte
@@ -79,7 +79,7 @@ Module libusb0
         Dim bDescriptorStructure As Byte
         Dim bEndpointAddress As Byte
         Dim bmAttributes As Byte
-        Dim wMaxPacketSize As Integer
+        Dim wMaxPacketSize As UShort
         Dim bInterval As Byte
         Dim bRefresh As Byte
         Dim bSynchAddress As Byte
@@ -100,7 +100,7 @@ Module libusb0
     Public Structure UsbConfigDescriptor
         Dim bLength As Byte
         Dim bDescriptorStructure As Byte
-        Dim wTotalLength As Integer
+        Dim wTotalLength As UShort
         Dim bNumInterfaces As Byte
         Dim bConfigurationValue As Byte
         Dim iConfiguration As Byte
@@ -133,7 +133,7 @@ Module libusb0
     Public Structure UsbHIDDescriptor
         Dim bLength As Byte
         Dim bDescriptorStructure As Byte
-        Dim bcdHID As Integer
+        Dim bcdHID As UShort
         Dim bCountryCode As Byte
         Dim bNumDescriptors As Byte
     End Structure
@@ -150,7 +150,7 @@ Module libusb0
     Public Declare Function usb_init Lib "libusb0.dll" Alias "usb_init" () As Boolean '//Initialize the USB interface (Win specific)
     Public Declare Unicode Function usb_set_debug Lib "libusb0.dll" Alias "usb_set_debug" (ByVal level As Integer) As Boolean
 
-    Public Declare Unicode Function usb_open Lib "libusb0.dll" Alias "usb_open" (ByRef dev As IntPtr) As Integer
+    Public Declare Unicode Function usb_open Lib "libusb0.dll" Alias "usb_open" (ByVal dev As IntPtr) As IntPtr
 
 
     ''' <summary>
@@ -205,6 +205,7 @@ Module libusb0
             Dim finalResult As System.Diagnostics.Process = System.Diagnostics.Process.Start(processStartInfo)
             ' The filter install has to finish before the device is restarted with devcon below.
             finalResult.WaitForExit()
+            finalResult.Dispose()
 
             '3.- Reiniciamos el device. 
             ' En el caso de 64bits win8 tenemos que usar un par de llamadas diferentes.
@@ -214,10 +215,12 @@ Module libusb0
                 ' *VID_1234&PID_5678*. The devcon process is not waited on, so the copies below
                 ' can run while the restart is still going.
                 Dim finalResult2 As System.Diagnostics.Process = System.Diagnostics.Process.Start(".\devcon\ia64\devcon.exe", "restart *" + devicePath.Replace(".", "&") + "*")
+                finalResult2?.Dispose()
                 installerResult = processorArchitecture + " 64 bit system"
             Else
                 installerResult = processorArchitecture + " 32 bit system"
                 Dim finalResult2 As System.Diagnostics.Process = System.Diagnostics.Process.Start(".\devcon\i386\devcon.exe", "restart *" + devicePath.Replace(".", "&") + "*")
+                finalResult2?.Dispose()
             End If
 
 
@@ -237,7 +240,7 @@ Module libusb0
                 Case "x86"
                     ' Windows x86
                     If (Not System.IO.File.Exists(System.Environment.SystemDirectory + "\libusb0.dll")) Then ' Entoces copiamos, el x86 tiene un nombre distinto y en System32
-                        FileCopy(installerPath + "libusb0_x86.dll", System.Environment.SystemDirectory + "\libusb0_x86.dll")
+                        FileCopy(installerPath + "libusb0_x86.dll", System.Environment.SystemDirectory + "\libusb0.dll")
                     End If
                     If (Not System.IO.File.Exists(System.Environment.SystemDirectory + "\drivers\libusb0.sys")) Then
                         FileCopy(installerPath + "libusb0.sys", System.Environment.SystemDirectory + "\drivers\libusb0.sys")
@@ -255,7 +258,7 @@ Module libusb0
         End Try
 
         '5.- Esperamos hasta que termina y relanzamos el programa
-        Process.Start("cmd", "/k timeout /t 16 /nobreak & start """" """ + Application.ExecutablePath + """ & exit")
+        Process.Start("cmd", "/k timeout /t 16 /nobreak & start """" """ + Application.ExecutablePath + """ & exit")?.Dispose()
         Return True
     End Function
 

@@ -146,6 +146,24 @@ Public Class MiniKeyViewsTests
         Assert.Equal("40 92 00 00 00 00", LogOf(board).Last())
     End Sub
 
+    <Theory>
+    <InlineData(GetType(USBMiniKeySLView), MiniSLPath, "FFA4")>
+    <InlineData(GetType(USBRockItView), RockItPath, "FFA5")>
+    Public Sub MiniSLAndRockItSaveToTheirOwnBoardWhenTwoAreOpen(viewType As Type, devicePath As String, pid As String)
+        Dim first As String = WriteBoard("path " & devicePath, "vid FFFF", "pid " & pid, "version 0101", "serial TWO0000000000001", "image 0A")
+        Dim second As String = Path.Combine(Path.GetDirectoryName(first), "second")
+        File.WriteAllLines(second, {"path " & devicePath & "2", "vid FFFF", "pid " & pid, "version 0101", "serial TWO0000000000002", "image 0A"})
+        Dim view As Control = OpenView(viewType, devicePath)
+        OpenView(viewType, devicePath & "2")
+        ClearLog(first)
+        ClearLog(second)
+
+        Find(Of Button)(view, "Button1").PerformClick()
+
+        Assert.Equal("40 92 00 00 00 00", LogOf(first).LastOrDefault())
+        Assert.Empty(LogOf(second))
+    End Sub
+
     <Fact>
     Public Sub RockItShowsItsTextsInTheChosenLanguage()
         WriteBoard(RockItBoard)

@@ -90,6 +90,22 @@ Public Class SLViewsTests
     End Sub
 
     <Fact>
+    Public Sub AnalogSLSavesToItsOwnBoardWhenTwoAreOpen()
+        Dim first As String = AnalogBoard()
+        Dim second As String = Path.Combine(Path.GetDirectoryName(first), "second")
+        File.WriteAllLines(second, File.ReadAllLines(first).Select(Function(l) l.Replace(AnalogPath, AnalogPath & "2").Replace("ASL0000000000001", "ASL0000000000002")))
+        Dim view As Control = OpenView(GetType(USBChallengerView), AnalogPath)
+        OpenView(GetType(USBChallengerView), AnalogPath & "2")
+        ClearLog(first)
+        ClearLog(second)
+
+        Find(Of Button)(view, "Button1").PerformClick()
+
+        Assert.Equal("40 92 00 00 00 00", LogOf(first).LastOrDefault())
+        Assert.Empty(LogOf(second))
+    End Sub
+
+    <Fact>
     Public Sub PuzzlePlusSLShowsTheImageAndSavesIt()
         Dim board As String = PuzzleBoard()
         Dim view As Control = OpenView(GetType(TelleLor2PATSAMView), PuzzlePath)
