@@ -330,7 +330,9 @@ Partial Public Class TelleLor2P
         ' These hold the last values read from the device, or the pause derived from the slider.
         deviceData.autofirePauseDuration = pauseDuration
         deviceData.autofireMakeDuration = makeDuration
-        Me.writeDeviceConfig(deviceData)
+        If Not Me.writeDeviceConfig(deviceData) Then
+            MsgBox(String.Format(My.Forms.Form1.lenguageDictionary.Item("cantSaveKeysText")), MsgBoxStyle.Critical, String.Format(My.Forms.Form1.lenguageDictionary.Item("cantSaveKeysTitle")))
+        End If
     End Sub
 
     Private Sub ButtonNANC_Click(sender As Object, e As EventArgs) Handles ButtonNANC.Click

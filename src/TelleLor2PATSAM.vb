@@ -45,8 +45,8 @@ Public Class TelleLor2PATSAM
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub commInUseSet()
-        ' The flag is only cleared by commInUseClear. If a WriteReport or ReadReport between
-        ' the set and the clear throws, every later call waits here forever.
+        ' The flag is only cleared by commInUseClear, which every caller runs in a Finally, so a
+        ' WriteReport or ReadReport that throws does not leave it set.
         If commInUse Then
             Console.WriteLine("Had to wait for USB Comm report")
         End If
@@ -236,9 +236,12 @@ Public Class TelleLor2PATSAM
             If ((157 - current_read_address) < read_size) Then read_size = 157 - current_read_address
             report.Data(2) = read_size
             commInUseSet()
-            _myDev.WriteReport(report)
-            report = _myDev.ReadReport()
-            commInUseClear()
+            Try
+                _myDev.WriteReport(report)
+                report = _myDev.ReadReport()
+            Finally
+                commInUseClear()
+            End Try
             ' A reply with the wrong command byte only beeps, and its data is still copied.
             If report.Data(0) <> &H90 Then Console.Beep()  'Problem!
             byte_ind = 0
@@ -262,9 +265,12 @@ Public Class TelleLor2PATSAM
         report.Data(1) = CByte(address And &HFF)
         report.Data(2) = 1
         commInUseSet()
-        _myDev.WriteReport(report)
-        report = _myDev.ReadReport()
-        commInUseClear()
+        Try
+            _myDev.WriteReport(report)
+            report = _myDev.ReadReport()
+        Finally
+            commInUseClear()
+        End Try
         Return report.Data(3)
     End Function
     ''' <summary>
@@ -288,9 +294,12 @@ Public Class TelleLor2PATSAM
             report.Data(2) = write_size
             Array.Copy(configArray, current_write_address, report.Data, 3, write_size)
             commInUseSet()
-            _myDev.WriteReport(report)
-            report = _myDev.ReadReport()
-            commInUseClear()
+            Try
+                _myDev.WriteReport(report)
+                report = _myDev.ReadReport()
+            Finally
+                commInUseClear()
+            End Try
             ' A reply echoing a different command only beeps and moves on. A reply echoing
             ' &H91 without "OK" stops at once and returns False, and chunks already sent stay
             ' written.
@@ -319,9 +328,12 @@ Public Class TelleLor2PATSAM
         report.Data(1) = 0
         report.Data(2) = 0
         commInUseSet()
-        _myDev.WriteReport(report)
-        report = _myDev.ReadReport()
-        commInUseClear()
+        Try
+            _myDev.WriteReport(report)
+            report = _myDev.ReadReport()
+        Finally
+            commInUseClear()
+        End Try
         If report.Data(3) <> &H4F Or report.Data(4) <> &H4B Then ' "OK"
             Return False
         End If
@@ -339,9 +351,12 @@ Public Class TelleLor2PATSAM
         report.Data(1) = 0  'ask for input report data
         report.Data(2) = 0
         commInUseSet()
-        _myDev.WriteReport(report)
-        report = _myDev.ReadReport()
-        commInUseClear()
+        Try
+            _myDev.WriteReport(report)
+            report = _myDev.ReadReport()
+        Finally
+            commInUseClear()
+        End Try
         ' When the device reports zero bytes, this returns Nothing rather than an empty array.
         ' Callers must handle Nothing.
         If report.Data(2) = 0 Then
@@ -575,8 +590,11 @@ Public Class TelleLor2PATSAM
         report.Data(1) = &HA5
         report.Data(2) = &H5A
         commInUseSet()
-        _myDev.WriteReport(report)
-        commInUseClear()
+        Try
+            _myDev.WriteReport(report)
+        Finally
+            commInUseClear()
+        End Try
         'should NOT get anything back
         Return True
     End Function

@@ -278,12 +278,14 @@ Public Class TelleLor2PATSAMView
             ' Read back after the pause so the view shows the board's values, not the local
             ' defaults.
             Me._myDev.ResetConfigurationToDefault()
-            Me._myDev.WriteConfigurationData()
+            If Not Me._myDev.WriteConfigurationData() Then
+                MsgBox(String.Format(Form1.lenguageDictionary("cantSaveKeysText")), MsgBoxStyle.Critical, String.Format(Form1.lenguageDictionary("cantSaveKeysTitle")))
+            End If
             Thread.Sleep(2000)
             Me._myDev.DeserializeConfigurationData(Me._myDev.ReadConfiguration())
             Call showDeviceCurrentConfig()
         Catch ex As Exception
-
+            MsgBox(String.Format(Form1.lenguageDictionary("cantSaveKeysText")), MsgBoxStyle.Critical, String.Format(Form1.lenguageDictionary("cantSaveKeysTitle")))
         Finally
             Me.Button2.Enabled = True
         End Try

@@ -115,9 +115,9 @@ Partial Public Class TelleLor2PKey
             End If
         End If
         _modelWatched = objectWatched
-        ' Only product ids &HFFF5 and &HFFF7 (Puzzle+) are treated as joystick mode. Any other id
-        ' means hybrid.
-        If _modelWatched.Attributes.ProductId = &HFFF5 Or _modelWatched.Attributes.ProductId = &HFFF7 Then  '65525 dec
+        ' Only product ids &HFFF5 and &HFFF7 (Puzzle+) are treated as joystick mode. Any other id,
+        ' or no device, means hybrid.
+        If Not IsNothing(_modelWatched) AndAlso (_modelWatched.Attributes.ProductId = &HFFF5 Or _modelWatched.Attributes.ProductId = &HFFF7) Then  '65525 dec
             deviceMode = TelleLorDeviceMode.DEVICE_MODE_JOYSTICK
         Else
             deviceMode = TelleLorDeviceMode.DEVICE_MODE_HYBRID
@@ -581,7 +581,9 @@ Partial Public Class TelleLor2PKey
         sendData.autofirePauseDuration = pauseDuration
         sendData.autofireMakeDuration = makeDuration
         sendData.debaucingValue = debauncingValue
-        writeDeviceConfig(sendData)
+        If Not writeDeviceConfig(sendData) Then
+            MsgBox(String.Format(Form1.lenguageDictionary("cantSaveKeysText")), MsgBoxStyle.Critical, String.Format(Form1.lenguageDictionary("cantSaveKeysTitle")))
+        End If
     End Sub
 
     Private Sub ButtonNANC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonNANC.Click
@@ -664,7 +666,11 @@ Partial Public Class TelleLor2PKey
         ' read succeeded and the low nibble of byte 1 is zero. Or does not short-circuit, so
         ' Data(1) is read even after a failed read.
         If report.ReadStatus = HidDeviceData.ReadStatus.Success = False Or (report.Data(1) And &HF) <> 0 Then
-            'the detection was not succesfull.
+            'the detection was not succesfull: the configuration saved before it is written back.
+            Dim restoreReport As New HidReport(ENDPOINT_DATA_SIZE)
+            restoreData(0) = &H1
+            Array.Copy(restoreData, restoreReport.Data, restoreReport.Data.Count)
+            _modelWatched.WriteReport(restoreReport)
             MsgBox(String.Format(Form1.lenguageDictionary("detectionFailedText")), vbExclamation, String.Format(Form1.lenguageDictionary("detectionFailedTitle")))
             Me.Enabled = True
             Exit Sub

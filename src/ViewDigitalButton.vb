@@ -131,8 +131,8 @@ Public Class ViewDigitalButton
 
     ''' <summary>
     ''' Grows from 2.25 in 0.25 steps until the text no longer fits the view width or the control
-    ''' height, then backs off 3.75. Nothing or empty text keeps the current size; text that fails
-    ''' at 2.25 gives -1.5.
+    ''' height, then backs off 3.75, to no less than 2.25. Nothing or empty text keeps the current
+    ''' size.
     ''' </summary>
     Private Function calculateSize(ByRef aLabel As Control) As Single
         Dim aFontSize As Single = 2.25 'arbitrary starting font
@@ -143,7 +143,7 @@ Public Class ViewDigitalButton
          Measure(aLabel.Text, aLabel.Font.Name, aFontSize).Height < aLabel.Height
             aFontSize = aFontSize + 0.25
         End While
-        Return aFontSize - 3.75
+        Return Math.Max(aFontSize - 3.75F, 2.25F)
     End Function
 
     Public Property description() As String
@@ -151,6 +151,8 @@ Public Class ViewDigitalButton
             Return nameText.Text
         End Get
         Set(ByVal value As String)
+            ' Kept for Load, which sets the label text again.
+            buttonName = value
             nameText.Text = value
         End Set
     End Property
@@ -254,6 +256,7 @@ Public Class ViewDigitalButton
         Dim hgt As Single = sz.Height
         gr.Dispose()
         MeasureBitmap.Dispose()
+        MeasureFont.Dispose()
         Return New Size(CInt(wid), CInt(hgt))
     End Function
 

@@ -204,10 +204,11 @@ Public Class ViewKeyboard
     End Sub
 
     Public Sub setDeviceMode(ByVal aMode As TelleLorDeviceMode)
-        ' Only joystick mode changes visibility here; hybrid mode only sets the button text.
+        ' Hybrid mode shows the keyboard settings again after joystick mode hid them.
         Select Case aMode
             Case TelleLorDeviceMode.DEVICE_MODE_HYBRID
                 ButtonToggleMode.Text = Form1.lenguageDictionary.Item("disableKeyboard")
+                Call KeyboardSettingsVisible(True)
             Case TelleLorDeviceMode.DEVICE_MODE_JOYSTICK
                 ButtonToggleMode.Text = Form1.lenguageDictionary.Item("enableKeyboard")
                 Call KeyboardSettingsVisible(False)

@@ -239,10 +239,10 @@ Public Class ViewKeyboardPlus
 
     Public Sub setDeviceMode(ByVal aMode As TelleLorDeviceMode)
         Select Case aMode
-            ' In hybrid mode only the caption changes, and the visibility of the settings is left
-            ' as it is.
+            ' Hybrid mode shows the keyboard settings again after joystick mode hid them.
             Case TelleLorDeviceMode.DEVICE_MODE_HYBRID
                 Me.ButtonToggleMode.Text = Form1.lenguageDictionary.Item("disableKeyboard")
+                Me.KeyboardSettingsVisible(True)
             Case TelleLorDeviceMode.DEVICE_MODE_JOYSTICK
                 Me.ButtonToggleMode.Text = Form1.lenguageDictionary.Item("enableKeyboard")
                 Me.KeyboardSettingsVisible(False)

@@ -292,7 +292,9 @@ Public Class TelleLor4P
         ' These hold the last values from the device or the track bar, whichever changed last.
         DeviceClass.autofirePauseDuration = pauseDuration
         DeviceClass.autofireMakeDuration = makeDuration
-        writeDeviceConfig(DeviceClass)
+        If Not writeDeviceConfig(DeviceClass) Then
+            MsgBox(String.Format(Form1.lenguageDictionary("cantSaveKeysText")), MsgBoxStyle.Critical, String.Format(Form1.lenguageDictionary("cantSaveKeysTitle")))
+        End If
     End Sub
 
     Private Sub ButtonNANC_Click(sender As System.Object, e As System.EventArgs) Handles ButtonNANC.Click

@@ -147,4 +147,29 @@ Public Class PuzzleKeyViewsTests
         Assert.True(Sent(board, "00 00 00 00"))
         view.stopRefreshingDevice()
     End Sub
+
+    <Fact>
+    Public Sub PuzzleOpensWhenItsBoardIsGone()
+        ' The board was unplugged after the device list showed it.
+        IO.File.Delete(PuzzleBoard("FFF6"))
+        Dim view As TelleLor2PKey = OpenView(GetType(TelleLor2PKey), DevicePath("FFF6"))
+        Assert.True(view.Visible)
+        view.stopRefreshingDevice()
+    End Sub
+
+    <Theory>
+    <InlineData(GetType(TelleLor2PKey), "FFF5", "FFF6", "ViewKeyboard1")>
+    <InlineData(GetType(TelleLorPlus2PKey), "FFF7", "FFF8", "ViewKeyboardPlus1")>
+    Public Sub HybridModeShowsTheKeyboardSettingsAgain(screen As Type, joystickPid As String, hybridPid As String, keyboard As String)
+        PuzzleBoard(joystickPid)
+        Dim view As TelleLor2PKey = OpenView(screen, DevicePath(joystickPid))
+        Find(Of TabControl)(view, "TabControl1").SelectedIndex = 2
+        Assert.False(Find(Of ComboBox)(Find(Of Control)(view, keyboard), "ComboInputs").Visible)
+
+        ' The board comes back in hybrid mode and ListDevice hands it to the same screen.
+        PuzzleBoard(hybridPid)
+        view.initialize(HidDevices.GetDevice(DevicePath(hybridPid)))
+        Assert.True(Find(Of ComboBox)(Find(Of Control)(view, keyboard), "ComboInputs").Visible)
+        view.stopRefreshingDevice()
+    End Sub
 End Class
