@@ -48,7 +48,10 @@ Public Module Harness
     ''' <summary>The board's log lines, without their kind.</summary>
     Public Function LogOf(boardFile As String) As List(Of String)
         If Not IO.File.Exists(boardFile & ".log") Then Return New List(Of String)
-        Return IO.File.ReadAllLines(boardFile & ".log").Select(Function(l) l.Substring(l.IndexOf(" "c) + 1)).ToList()
+        ' Shared for writing: the board's stand-in appends on a read thread, and Mono refuses its write while a read-only share is open.
+        Using reader As New StreamReader(New FileStream(boardFile & ".log", FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+            Return reader.ReadToEnd().Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.Substring(l.IndexOf(" "c) + 1)).ToList()
+        End Using
     End Function
 
     Public Sub ClearLog(boardFile As String)
