@@ -216,10 +216,10 @@ Public Class USBChallengerView
             ' Because sn is ByRef, the caller's array is replaced by this 33-byte buffer. Its
             ' original size does not matter.
             sn = SerialNumber
-        Catch generatedExceptionName As Exception
+        Catch ex As Exception
             ' Any failure is rethrown with the device path, keeping the original as the inner
             ' exception.
-            Throw New Exception(String.Format("Error accessing HID device '{0}'.", _myDev._myDev.DevicePath), generatedExceptionName)
+            Throw New Exception(String.Format("Error accessing HID device '{0}'.", _myDev._myDev.DevicePath), ex)
         Finally
             If hidHandle <> IntPtr.Zero Then
                 'The handle was not obtained by this class.

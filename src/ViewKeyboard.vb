@@ -3,7 +3,7 @@ Public Class ViewKeyboard
     'console keycodes &controlcodes
     Dim keyCodes As New ArrayList
 
-    'con51vertimos control codes en array y unimos con keycodes
+    'convertimos control codes en array y unimos con keycodes
     Protected Friend _keyValues(29) As keyValue4
 
     Private Sub ViewKeyboard_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -59,7 +59,7 @@ Module libusb0
     Public Const USB_MAXINTERFACES = 32
     Public Structure UsbDeviceDescriptor
         Dim bLength As Byte
-        Dim bDescriptorStructure As Byte
+        Dim bDescriptorType As Byte
         Dim bcdUSB As UShort
         Dim bDeviceClass As Byte
         Dim bDeviceSubClass As Byte
@@ -76,7 +76,7 @@ Module libusb0
 
     Public Structure UsbEndPointDescriptor
         Dim bLength As Byte
-        Dim bDescriptorStructure As Byte
+        Dim bDescriptorType As Byte
         Dim bEndpointAddress As Byte
         Dim bmAttributes As Byte
         Dim wMaxPacketSize As UShort
@@ -87,7 +87,7 @@ Module libusb0
 
     Public Structure UsbInterfaceDescriptor
         Dim bLength As Byte
-        Dim bDescriptorStructure As Byte
+        Dim bDescriptorType As Byte
         Dim bInterfaceNumber As Byte
         Dim bAlternateSetting As Byte
         Dim bNumEndpoints As Byte
@@ -99,7 +99,7 @@ Module libusb0
 
     Public Structure UsbConfigDescriptor
         Dim bLength As Byte
-        Dim bDescriptorStructure As Byte
+        Dim bDescriptorType As Byte
         Dim wTotalLength As UShort
         Dim bNumInterfaces As Byte
         Dim bConfigurationValue As Byte
@@ -126,20 +126,20 @@ Module libusb0
 
     Public Structure UsbStringDescriptor
         Dim bLength As Byte
-        Dim bDescriptorStructure As Byte
+        Dim bDescriptorType As Byte
         Dim wData As Long
     End Structure
 
     Public Structure UsbHIDDescriptor
         Dim bLength As Byte
-        Dim bDescriptorStructure As Byte
+        Dim bDescriptorType As Byte
         Dim bcdHID As UShort
         Dim bCountryCode As Byte
         Dim bNumDescriptors As Byte
     End Structure
 
     Public Structure UsbCtrlSetup
-        Dim bRequestStructure As Byte
+        Dim bRequestType As Byte
         Dim bRequest As Byte
         Dim wValue As Integer
         Dim wIndex As Integer
