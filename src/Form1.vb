@@ -275,13 +275,13 @@ Public Class Form1
 
     Private Sub checkUpdate()
 
-        Dim parties() As String, viewPoints() As String
+        Dim remoteVersionParts() As String, localVersionParts() As String
         Dim palabra As String = URLFileGet.getString("http://www.vendor.example/products/soft/usbpctrev")
-        parties = palabra.Split(".")
-        viewPoints = Application.ProductVersion.Split(".")
-        For i = 0 To Math.Min(viewPoints.Length, parties.Length) - 1
-            If Convert.ToInt32(parties(i)) > Convert.ToInt32(viewPoints(i)) Then
-                Dim entireMessage As String = String.Format(lenguageDictionary("newVersionFound")) + " (" + String.Join(".", parties) + "). " + String.Format(lenguageDictionary("wantToUpdate"))
+        remoteVersionParts = palabra.Split(".")
+        localVersionParts = Application.ProductVersion.Split(".")
+        For i = 0 To Math.Min(localVersionParts.Length, remoteVersionParts.Length) - 1
+            If Convert.ToInt32(remoteVersionParts(i)) > Convert.ToInt32(localVersionParts(i)) Then
+                Dim entireMessage As String = String.Format(lenguageDictionary("newVersionFound")) + " (" + String.Join(".", remoteVersionParts) + "). " + String.Format(lenguageDictionary("wantToUpdate"))
                 If (MsgBox(entireMessage, MsgBoxStyle.YesNo) = MsgBoxResult.Yes) Then
                     Me.Hide()
                     FormProgress.getFile("http://vendor.example/products/soft/USB%20Puzzle%20Configuration%20Tool.zip", Path.GetTempPath + "USB Puzzle Configuration Tool.zip", "", "")
@@ -300,7 +300,7 @@ Public Class Form1
                 End If
                 Exit For
             End If
-            If Convert.ToInt32(parties(i)) < Convert.ToInt32(viewPoints(i)) Then Exit For
+            If Convert.ToInt32(remoteVersionParts(i)) < Convert.ToInt32(localVersionParts(i)) Then Exit For
         Next
         Me.Show()
     End Sub

@@ -185,7 +185,7 @@ Public Class ListDevice : Implements INotifyPropertyChanged
     End Sub
 
     Private Sub loadNewDeviceView()
-        Dim b As Object = Nothing
+        Dim wmp As Object = Nothing
         ' The view is late-bound, so deviceType needs a public parameterless constructor and every
         ' member called on it.
         _viewModel = Activator.CreateInstance(deviceType)
@@ -194,14 +194,14 @@ Public Class ListDevice : Implements INotifyPropertyChanged
         _viewModel.BringToFront()
         _viewModel.show()
         Try
-            b = New Object
+            wmp = New Object
         Catch ex As Exception
 
         End Try
 
         _viewModel.initialize(HidDevices.GetDevice(devicePath))
         If My.Settings.CanPlayAudio Then
-            _viewModel.startRefreshingDevice(New MediaOptions(b, True, True, True, True))
+            _viewModel.startRefreshingDevice(New MediaOptions(wmp, True, True, True, True))
         Else
             _viewModel.startRefreshingDevice(New MediaOptions(Nothing, False, True, True, True))
         End If

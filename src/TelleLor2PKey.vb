@@ -162,7 +162,7 @@ Partial Public Class TelleLor2PKey
     End Sub
 
     Public Sub startRefreshingDevice(ByVal artWorkOptions As MediaOptions)
-        Dim _Repos As HidReport
+        Dim request As HidReport
         _artWorkOptions = artWorkOptions
 
         If IsNothing(_modelWatched) Then
@@ -172,10 +172,10 @@ Partial Public Class TelleLor2PKey
             End If
             getDeviceConfig()
             _firstDeviceData = True
-            _Repos = New HidReport(ENDPOINT_DATA_SIZE)
-            _Repos.ReportId = &H0
-            _Repos.Data(0) = TelleLorCMD.CMD_GET_CONFIG1
-            _modelWatched.WriteReport(_Repos)
+            request = New HidReport(ENDPOINT_DATA_SIZE)
+            request.ReportId = &H0
+            request.Data(0) = TelleLorCMD.CMD_GET_CONFIG1
+            _modelWatched.WriteReport(request)
             ' Starts the asynchronous poll. ReadDeviceData re-issues the CONFIG1 request and the
             ' next read on each callback, so the chain never stops by itself.
             _modelWatched.ReadReport(AddressOf ReadDeviceData)
@@ -190,11 +190,11 @@ Partial Public Class TelleLor2PKey
         Else
 
             'keep alive pining.
-            Dim _Repos As New HidReport(ENDPOINT_DATA_SIZE)
+            Dim request As New HidReport(ENDPOINT_DATA_SIZE)
             ' The next request and read are queued before this report is processed, so a slow UI
             ' refresh does not stall polling.
-            _Repos.Data(0) = TelleLorCMD.CMD_GET_CONFIG1
-            _modelWatched.WriteReport(_Repos)
+            request.Data(0) = TelleLorCMD.CMD_GET_CONFIG1
+            _modelWatched.WriteReport(request)
             'wait for response, or error code.
             _modelWatched.ReadReport(AddressOf ReadDeviceData)
 
@@ -943,21 +943,21 @@ Partial Public Class TelleLor2PKey
     ''' deviceMode is not updated here. It is set only from the product id in initialize.
     ''' </summary>
     Private Sub setDeviceMode(ByVal aDeviceMode As TelleLorDeviceMode)
-        Dim _Repos As New HidReport(ENDPOINT_DATA_SIZE)
+        Dim request As New HidReport(ENDPOINT_DATA_SIZE)
         Dim count As Integer = 0
-        _Repos.ReportId = &H0
-        _Repos.Data(0) = 13
-        _Repos.Data(1) = aDeviceMode
+        request.ReportId = &H0
+        request.Data(0) = 13
+        request.Data(1) = aDeviceMode
         ' Gives up after 11 failed writes and returns without sending the second report.
-        While Not _modelWatched.WriteReport(_Repos)
+        While Not _modelWatched.WriteReport(request)
             count += 1
             If count > 10 Then Exit Sub
         End While
 
-        _Repos.ReportId = &H0
-        _Repos.Data(0) = &H7F
+        request.ReportId = &H0
+        request.Data(0) = &H7F
         ' count continues from the first loop, so the limit covers both loops together.
-        While Not _modelWatched.WriteReport(_Repos)
+        While Not _modelWatched.WriteReport(request)
             count += 1
             If count > 2000 Then Exit While
         End While

@@ -88,10 +88,10 @@ Public Class USBBU0836XView
                 keyCodes.Add(keyB)
             End If
         Next
-        For ret As Integer = 0 To &HFF
+        For code As Integer = 0 To &HFF
             Dim key As New keyValue
             key.modifierMode = 0
-            key.keyCode = CByte(ret)
+            key.keyCode = CByte(code)
             If key.keyString <> Nothing Then
                 keyCodes.Add(key)
             End If

@@ -136,17 +136,17 @@ Public Class USBMiniKeySLView
         Dim selectedDev As LibUsbDotNet.UsbDevice = Nothing
 
         Dim allDevices As LibUsbDotNet.Main.UsbRegDeviceList = LibUsbDotNet.UsbDevice.AllDevices
-        Dim mfgStr() As Byte = New Byte(63) {}
+        Dim serialBytes() As Byte = New Byte(63) {}
         Dim validSerialString As New String("")
         Dim serialSting As New String("")
-        ReadSerialNumber(mfgStr)
+        ReadSerialNumber(serialBytes)
         Dim regDevice As LibUsbDotNet.Main.UsbRegistry
         ' The HID serial is UTF-16. Only its first 32 bytes, at most 16 characters, are converted
         ' to ASCII for the comparison.
         validSerialString = System.Text.Encoding.ASCII.GetString(
             System.Text.Encoding.Convert(
               System.Text.Encoding.Unicode,
-              System.Text.Encoding.ASCII, mfgStr, 0, 32))
+              System.Text.Encoding.ASCII, serialBytes, 0, 32))
 
 
         For Each regDevice In allDevices
@@ -190,7 +190,7 @@ Public Class USBMiniKeySLView
 
                 'Bug in CreateFile requires non zero security attributes structure.
                 Dim lpSec As IntPtr = Marshal.AllocCoTaskMem(Marshal.SizeOf(securityAttributes))
-                Dim kk As Integer = 0
+                Dim dwFlagsAndAttributes As Integer = 0
                 securityAttributes.lpSecurityDescriptor = IntPtr.Zero
                 securityAttributes.bInheritHandle = True
                 securityAttributes.nLength = Marshal.SizeOf(securityAttributes)
@@ -200,7 +200,7 @@ Public Class USBMiniKeySLView
                 writeHandle = Importdll.CreateFile(_myDev._myDev.DevicePath,
                     Importdll.EFileAccess.NONE,
                     Importdll.EFileShare.FILE_SHARE_READ Or Importdll.EFileShare.FILE_SHARE_WRITE,
-                    lpSec, Importdll.ECreationDisposition.OPEN_EXISTING, kk, Nothing)
+                    lpSec, Importdll.ECreationDisposition.OPEN_EXISTING, dwFlagsAndAttributes, Nothing)
                 Marshal.FreeCoTaskMem(lpSec)
                 bRet = Importdll.HidD_GetSerialNumberString(writeHandle, arrSn, arrSn.Length)
             End If

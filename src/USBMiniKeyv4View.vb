@@ -81,23 +81,23 @@ Public Class USBMiniKeyv4View
     Public Sub GetConfigurationData(cmd As TelleLorCMD)
         Dim tries As Integer
 
-        Dim t As HidLibrary.HidReport = New HidLibrary.HidReport(ENDPOINT_DATA_SIZE)
+        Dim report As HidLibrary.HidReport = New HidLibrary.HidReport(ENDPOINT_DATA_SIZE)
         done = False
 
         While tries < 100
             If done = True Then
                 Exit While
             End If
-            t.ReportId = 0
-            t.Data(0) = cmd
+            report.ReportId = 0
+            report.Data(0) = cmd
             ' The last byte carries the command Xor &HFF as a check. For example, a command of 5
             ' goes out with 250 (&HFA) in byte 31.
-            t.Data(ENDPOINT_DATA_SIZE - 1) = cmd Xor &HFF
-            _myDev._myDev.WriteReport(t)
+            report.Data(ENDPOINT_DATA_SIZE - 1) = cmd Xor &HFF
+            _myDev._myDev.WriteReport(report)
             ' The report read back becomes the next request. Only its report id and its first and
             ' last bytes are rewritten before it is sent again.
-            t = _myDev._myDev.ReadReport(100)
-            ReceivedData(t)
+            report = _myDev._myDev.ReadReport(100)
+            ReceivedData(report)
             tries += 1
         End While
 

@@ -91,7 +91,7 @@ Public Class USBPS3
 		Try
 			' Upper bound 32 makes 33 bytes. Byte 1 carries the command, here &HF to request
 			' axis data.
-			Dim receiveBuffer(32) As Byte
+			Dim sendBuffer(32) As Byte
 			Dim receiveData As HidDeviceData
 			If IsNothing(_myDev) Then
 				Return False
@@ -100,9 +100,9 @@ Public Class USBPS3
 				_myDev.OpenDevice()
 			End If
 
-			receiveBuffer(0) = 0	'Seguramente es el reporte
-			receiveBuffer(1) = &HF
-			If Not _myDev.Write(receiveBuffer) Then
+			sendBuffer(0) = 0	'Seguramente es el reporte
+			sendBuffer(1) = &HF
+			If Not _myDev.Write(sendBuffer) Then
 				Return False
 			End If
 			' Waits up to 200 ms. Reply byte 2 is the axis mask and bytes 3 to 10 are the
@@ -138,7 +138,7 @@ Public Class USBPS3
 		End If
 
 		Try
-			Dim receiveBuffer(32) As Byte
+			Dim sendBuffer(32) As Byte
 			Dim receiveData As HidDeviceData
 			If IsNothing(_myDev) Then
 				Return False
@@ -147,9 +147,9 @@ Public Class USBPS3
 				_myDev.OpenDevice()
 			End If
 
-			receiveBuffer(0) = 0
-			receiveBuffer(1) = 4
-			If Not _myDev.Write(receiveBuffer) Then
+			sendBuffer(0) = 0
+			sendBuffer(1) = 4
+			If Not _myDev.Write(sendBuffer) Then
 				Return False
 			End If
 			receiveData = _myDev.Read(200)

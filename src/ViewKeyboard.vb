@@ -46,16 +46,16 @@ Public Class ViewKeyboard
     Public Sub refreshData(ByRef newDeserData As TelleLorDeserializeData)
         If (newDeserData.config2Valid) Then
             'init variables
-            Dim buttonType As Integer
-            buttonType = 0
-            Dim buttonToggled As Integer
-            buttonToggled = 0
+            Dim player As Integer
+            player = 0
+            Dim playerButton As Integer
+            playerButton = 0
             Dim button As Integer
             ' button starts at 0 and is never reset. Two rows of 15 fill entries 0 to 29 in
-            ' ComboInputs order; buttonType 1 with buttonToggled 3 gives button 18, PLAYER2 LEFT.
-            For buttonType = 0 To 1
-                For buttonToggled = 0 To 14
-                    _keyValues(button).active = newDeserData.buttonKeybActivated(buttonType, buttonToggled)
+            ' ComboInputs order; player 1 with playerButton 3 gives button 18, PLAYER2 LEFT.
+            For player = 0 To 1
+                For playerButton = 0 To 14
+                    _keyValues(button).active = newDeserData.buttonKeybActivated(player, playerButton)
                     button = button + 1
                 Next
             Next

@@ -162,7 +162,7 @@ Module libusb0
         ' 1.- Debemos saber si estamos en 64 o 32 bits
         Dim installerPath As String = ""
         Dim processorArchitecture As String = ""
-        Dim installerResult As String = ""
+        Dim systemDescription As String = ""
         ' Any answer other than OK ends the whole application with End. The method then never
         ' returns and no cleanup runs.
         If MessageBox.Show("La instalación de la librería y filtro LibUSB es necesaria para configurar este producto. ¿Procedo a intentar instalarlos?", "Prerequisito necesario", MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation) <> Windows.Forms.DialogResult.OK Then
@@ -202,10 +202,10 @@ Module libusb0
                 .Verb = "runas"
                 .Arguments = "install --device=USB\" + devicePath
             End With
-            Dim finalResult As System.Diagnostics.Process = System.Diagnostics.Process.Start(processStartInfo)
+            Dim installerProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(processStartInfo)
             ' The filter install has to finish before the device is restarted with devcon below.
-            finalResult.WaitForExit()
-            finalResult.Dispose()
+            installerProcess.WaitForExit()
+            installerProcess.Dispose()
 
             '3.- Reiniciamos el device. 
             ' En el caso de 64bits win8 tenemos que usar un par de llamadas diferentes.
@@ -214,13 +214,13 @@ Module libusb0
                 ' Every "." in devicePath becomes "&", so "VID_1234.PID_5678" is matched as
                 ' *VID_1234&PID_5678*. The devcon process is not waited on, so the copies below
                 ' can run while the restart is still going.
-                Dim finalResult2 As System.Diagnostics.Process = System.Diagnostics.Process.Start(".\devcon\ia64\devcon.exe", "restart *" + devicePath.Replace(".", "&") + "*")
-                finalResult2?.Dispose()
-                installerResult = processorArchitecture + " 64 bit system"
+                Dim devconProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(".\devcon\ia64\devcon.exe", "restart *" + devicePath.Replace(".", "&") + "*")
+                devconProcess?.Dispose()
+                systemDescription = processorArchitecture + " 64 bit system"
             Else
-                installerResult = processorArchitecture + " 32 bit system"
-                Dim finalResult2 As System.Diagnostics.Process = System.Diagnostics.Process.Start(".\devcon\i386\devcon.exe", "restart *" + devicePath.Replace(".", "&") + "*")
-                finalResult2?.Dispose()
+                systemDescription = processorArchitecture + " 32 bit system"
+                Dim devconProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(".\devcon\i386\devcon.exe", "restart *" + devicePath.Replace(".", "&") + "*")
+                devconProcess?.Dispose()
             End If
 
 
@@ -251,9 +251,9 @@ Module libusb0
             End Select
 
         Catch ex As Exception
-            ' installerResult stays empty if the failure happens before the devcon step. The title
+            ' systemDescription stays empty if the failure happens before the devcon step. The title
             ' then ends right after "System is: ".
-            MessageBox.Show(String.Format("Error al intentar lanzar instalador LibUsb." + vbCrLf + "Descripción: {0}", ex.Message), "Error lanzando ""install-filter-win.exe"" System is: " + installerResult, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(String.Format("Error al intentar lanzar instalador LibUsb." + vbCrLf + "Descripción: {0}", ex.Message), "Error lanzando ""install-filter-win.exe"" System is: " + systemDescription, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
 
