@@ -21,7 +21,7 @@ Public Class DaytonaUSB
             If Not _myDev.IsOpen Then _myDev.OpenDevice()
             'form report and fill initial bytes
             aRepCarray(0) = 0 'Report ID
-            aRepCarray(1) = 3 'Command
+            aRepCarray(1) = DaytonaUSBCMDs.CMD_GET_CFG_DAYTONA_SHIFT 'Command
             aRepCarray(32) = aRepCarray(1) Xor 255
             If _myDev.Write(aRepCarray) = False Then
                 Return False
@@ -29,7 +29,7 @@ Public Class DaytonaUSB
 
             'read report
             aReportHid = _myDev.ReadReport()
-            If aReportHid.ReadStatus <> 0 Then
+            If aReportHid.ReadStatus <> HidLibrary.HidDeviceData.ReadStatus.Success Then
                 Return False
             End If
             ' The shift mode comes from byte 1 of the reply.
@@ -50,7 +50,7 @@ Public Class DaytonaUSB
 
             Dim aRepCarray(32) As Byte
             aRepCarray(0) = 0 ' Report id
-            aRepCarray(1) = 2 ' Command
+            aRepCarray(1) = DaytonaUSBCMDs.CMD_SET_CFG_DAYTONA_SHIFT ' Command
             aRepCarray(2) = CInt(_mode)
             ' The check byte for command 2 is 253.
             aRepCarray(32) = aRepCarray(1) Xor 255

@@ -154,7 +154,7 @@ Public Class MidaNexBoard
     ''' MODE_64_BUTTONS instead.
     ''' </summary>
     Public Function readBoardMode() As MidaNexBoardModes
-        If IsNothing(_myDev) Then Return -1
+        If IsNothing(_myDev) Then Return MidaNexBoardModes.NULL
         Try
             Dim messageBuffer(32) As Byte
             Dim aHidData As HidDeviceData
@@ -176,7 +176,7 @@ Public Class MidaNexBoard
         Catch ex As Exception
         End Try
 
-        Return -1
+        Return MidaNexBoardModes.NULL
     End Function
 
     Public Function writeBoardMode(ByVal aMode As MidaNexBoardModes) As Boolean

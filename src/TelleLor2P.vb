@@ -568,7 +568,7 @@ Partial Public Class TelleLor2P
         If Not Me._modelWatched.IsOpen Then
             Exit Sub
         End If
-        Dim deviceData As Byte() = New Byte(33 - 1) {}
+        Dim deviceData As Byte() = New Byte(ENDPOINT_DATA_SIZE) {}
         deviceData = SerializeDefautData()
         deviceData(1) = &H1 'old data is available
         Me._modelWatched.Write(deviceData)
@@ -616,7 +616,7 @@ Partial Public Class TelleLor2P
         If Not Me._modelWatched.IsOpen Then
             Exit Sub
         End If
-        Dim deviceData As Byte() = New Byte(33 - 1) {}
+        Dim deviceData As Byte() = New Byte(ENDPOINT_DATA_SIZE) {}
         ' Unlike the configuration writes, which set byte 1 to 1, this sends 33 zero bytes.
         deviceData(1) = &H0 'old data is riped
         Me._modelWatched.Write(deviceData)

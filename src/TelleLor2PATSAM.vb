@@ -229,7 +229,7 @@ Public Class TelleLor2PATSAM
         'Try to use HidLibrary
         While current_read_address < 157
             report.ReportId = &H0
-            report.Data(0) = &H90
+            report.Data(0) = TelleLorATSAMCMD.REQUEST_CONFIG_READ
             ' The address goes out in one byte. The highest start used is 145.
             report.Data(1) = current_read_address
             read_size = 29
@@ -243,7 +243,7 @@ Public Class TelleLor2PATSAM
                 commInUseClear()
             End Try
             ' A reply with the wrong command byte only beeps, and its data is still copied.
-            If report.Data(0) <> &H90 Then Console.Beep()  'Problem!
+            If report.Data(0) <> TelleLorATSAMCMD.REQUEST_CONFIG_READ Then Console.Beep()  'Problem!
             byte_ind = 0
             ' The count comes from the device's reply in Data(2), not from read_size. The
             ' address advances by the number of bytes actually copied.
@@ -260,7 +260,7 @@ Public Class TelleLor2PATSAM
         Dim report As New HidReport(32)
 
         report.ReportId = &H0
-        report.Data(0) = &H90
+        report.Data(0) = TelleLorATSAMCMD.REQUEST_CONFIG_READ
         ' Only the low byte of the address is sent, so addresses 256 and above wrap around.
         report.Data(1) = CByte(address And &HFF)
         report.Data(2) = 1
@@ -287,7 +287,7 @@ Public Class TelleLor2PATSAM
         configArray = Me.SerializeConfigurationData()
         While current_write_address < configArray.Length
             report.ReportId = &H0
-            report.Data(0) = &H91
+            report.Data(0) = TelleLorATSAMCMD.REQUEST_CONFIG_WRITE
             report.Data(1) = current_write_address
             write_size = 29
             If ((configArray.Length - current_write_address) < write_size) Then write_size = configArray.Length - current_write_address
@@ -303,7 +303,7 @@ Public Class TelleLor2PATSAM
             ' A reply echoing a different command only beeps and moves on. A reply echoing
             ' &H91 without "OK" stops at once and returns False, and chunks already sent stay
             ' written.
-            If report.Data(0) = &H91 Then
+            If report.Data(0) = TelleLorATSAMCMD.REQUEST_CONFIG_WRITE Then
                 If report.Data(3) <> &H4F Or report.Data(4) <> &H4B Then ' "OK"
                     Return False
                 End If
@@ -324,7 +324,7 @@ Public Class TelleLor2PATSAM
 
         'Try to use HidLibrary
         report.ReportId = &H0
-        report.Data(0) = &H92
+        report.Data(0) = TelleLorATSAMCMD.REQUEST_CONFIG_STORE
         report.Data(1) = 0
         report.Data(2) = 0
         commInUseSet()
@@ -347,7 +347,7 @@ Public Class TelleLor2PATSAM
         Dim _tmp As Int32
         'Try to use HidLibrary
         report.ReportId = &H0
-        report.Data(0) = &HA0
+        report.Data(0) = TelleLorATSAMCMD.REQUEST_INPUTS_READ
         report.Data(1) = 0  'ask for input report data
         report.Data(2) = 0
         commInUseSet()
@@ -586,7 +586,7 @@ Public Class TelleLor2PATSAM
 
         'Try to use HidLibrary
         report.ReportId = &H0
-        report.Data(0) = &HF0
+        report.Data(0) = TelleLorATSAMCMD.REQUEST_ENTER_BOOTLOADER
         report.Data(1) = &HA5
         report.Data(2) = &H5A
         commInUseSet()

@@ -330,7 +330,7 @@ Partial Public Class TelleLor2PKey
     ''' Write layout: index 0 is report id 0 and index 1 is the command. The array has 33 elements.
     ''' </summary>
     Public Function SerializeDefautData() As Byte()
-        Dim bytes(32) As Byte
+        Dim bytes(ENDPOINT_DATA_SIZE) As Byte
         bytes(1) = TelleLorCMD.CMD_SET_CONFIG1
         bytes(2) = ENDPOINT_DATA_SIZE
         bytes(3) = &HFF
@@ -348,7 +348,7 @@ Partial Public Class TelleLor2PKey
     End Function
 
     Public Function SerializeDefautData2() As Byte()
-        Dim bytes(32) As Byte
+        Dim bytes(ENDPOINT_DATA_SIZE) As Byte
         bytes(1) = TelleLorCMD.CMD_SET_CONFIG2
         bytes(2) = &HFF
         bytes(3) = &HFF
@@ -390,7 +390,7 @@ Partial Public Class TelleLor2PKey
     ''' Same bytes as SerializeDefautData; &amp;H11 is 17.
     ''' </summary>
     Public Function SerializeDefautDataDalroZo() As Byte()
-        Dim bytes(32) As Byte
+        Dim bytes(ENDPOINT_DATA_SIZE) As Byte
         bytes(1) = TelleLorCMD.CMD_SET_CONFIG1
         bytes(2) = ENDPOINT_DATA_SIZE
         bytes(3) = &HFF
@@ -408,7 +408,7 @@ Partial Public Class TelleLor2PKey
     End Function
 
     Public Function SerializeDefautDataDalroZo2() As Byte()
-        Dim bytes(32) As Byte
+        Dim bytes(ENDPOINT_DATA_SIZE) As Byte
         bytes(1) = TelleLorCMD.CMD_SET_CONFIG2
         bytes(2) = &HFF
         bytes(3) = &HFF
@@ -668,7 +668,7 @@ Partial Public Class TelleLor2PKey
         If report.ReadStatus = HidDeviceData.ReadStatus.Success = False Or (report.Data(1) And &HF) <> 0 Then
             'the detection was not succesfull: the configuration saved before it is written back.
             Dim restoreReport As New HidReport(ENDPOINT_DATA_SIZE)
-            restoreData(0) = &H1
+            restoreData(0) = TelleLorCMD.CMD_SET_CONFIG1
             Array.Copy(restoreData, restoreReport.Data, restoreReport.Data.Count)
             _modelWatched.WriteReport(restoreReport)
             MsgBox(String.Format(Form1.lenguageDictionary("detectionFailedText")), vbExclamation, String.Format(Form1.lenguageDictionary("detectionFailedTitle")))
@@ -784,7 +784,7 @@ Partial Public Class TelleLor2PKey
         newSentData = restoreDeviceData()
         ' newSentData uses the read layout (32 bytes, no report id), so byte 0 is the command byte
         ' that WriteReport sends.
-        newSentData(0) = &H1
+        newSentData(0) = TelleLorCMD.CMD_SET_CONFIG1
         For i As Integer = 0 To autofireData.Count - 1
             newSentData(13 + i) = autofireData(i)
         Next
@@ -852,7 +852,7 @@ Partial Public Class TelleLor2PKey
         If _modelWatched.IsOpen = False Then
             Exit Sub
         End If
-        Dim SentData(32) As Byte
+        Dim SentData(ENDPOINT_DATA_SIZE) As Byte
 
         ' The returned array replaces the one allocated above. Each default packet is written
         ' whatever the previous Write returned.
@@ -915,10 +915,10 @@ Partial Public Class TelleLor2PKey
         If _modelWatched.IsOpen = False Then
             Exit Sub
         End If
-        Dim SentData(32) As Byte
+        Dim SentData(ENDPOINT_DATA_SIZE) As Byte
 
         ' Sends a packet whose command byte, at index 1, is 0.
-        SentData(1) = &H0
+        SentData(1) = TelleLorCMD.CMD_IDENTIFY
         _modelWatched.Write(SentData)
     End Sub
 
@@ -946,7 +946,7 @@ Partial Public Class TelleLor2PKey
         Dim request As New HidReport(ENDPOINT_DATA_SIZE)
         Dim count As Integer = 0
         request.ReportId = &H0
-        request.Data(0) = 13
+        request.Data(0) = TelleLorCMD.CMD_SET_DEVICE_MODE
         request.Data(1) = aDeviceMode
         ' Gives up after 11 failed writes and returns without sending the second report.
         While Not _modelWatched.WriteReport(request)
@@ -955,7 +955,7 @@ Partial Public Class TelleLor2PKey
         End While
 
         request.ReportId = &H0
-        request.Data(0) = &H7F
+        request.Data(0) = TelleLorCMD.CMD_RESET
         ' count continues from the first loop, so the limit covers both loops together.
         While Not _modelWatched.WriteReport(request)
             count += 1

@@ -79,7 +79,7 @@ Public Class USBMiniAnalog
             ' The read waits up to 200 ms. Reply byte 2 holds the axis bits and bytes 3 to 10 hold
             ' the eight values, the same layout writeAxesInfo sends.
             data = _myDev.Read(200)
-            If data.Status <> 0 Then Return False
+            If data.Status <> HidDeviceData.ReadStatus.Success Then Return False
             _axes_disabled = data.Data(2)
             _disabled_values(0) = data.Data(3)
             _disabled_values(1) = data.Data(4)

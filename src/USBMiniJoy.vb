@@ -31,7 +31,7 @@ Public Class USBMiniJoy
             ' Upper bound 32 makes 33 bytes: report ID 0 at index 0, then a 32-byte report.
             Dim request() As Byte = New Byte(32) {}
             request(0) = 0
-            request(1) = &H11
+            request(1) = USBMiniJoyCMD.CMD_GET_ROT_ENC_CONFIG
             If Not _myDev.Write(request) Then
                 Return False
             End If
@@ -70,7 +70,7 @@ Public Class USBMiniJoy
 
             Dim request() As Byte = New Byte(32) {}
             request(0) = 0
-            request(1) = &H10
+            request(1) = USBMiniJoyCMD.CMD_SET_ROT_ENC_CONFIG
             request(2) = _ROT_ENC_COUNT
             request(3) = _ROT_ENC_INITIAL_BUTTON_NMR
             request(4) = _ROT_ENC_PRESSED_LOOPS_COUNT

@@ -73,7 +73,7 @@ Public Class USBMiniKeySL
                 ' Waits up to 200 ms for the reply. A failure stops the loop, leaving keys already
                 ' read updated.
                 rtn = _myDev.Read(200)
-                If rtn.Status <> 0 Then Return False
+                If rtn.Status <> HidDeviceData.ReadStatus.Success Then Return False
 
                 ' The reply carries the modifier in byte 3 and the key code in byte 4, the same
                 ' places writeKey uses.

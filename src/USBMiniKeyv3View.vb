@@ -121,7 +121,7 @@ Public Class USBMiniKeyv3View
         ' Type 2 is the report the device keeps sending and does not end a GetConfigurationData
         ' wait. Types 4, 6, 8, &H11 and 19 are the replies that end it. Any other type is ignored.
         Select Case data(0) And &H7F
-            Case 2
+            Case TelleLorCMD.CMD_GET_ALTERED_PARAMS
                 searchDeviceChanges(lastDeviceData, data, _firstDeviceData)
                 ' The copy is taken after the comparison, so the next type 2 report is compared
                 ' with this one rather than with itself.
@@ -130,7 +130,7 @@ Public Class USBMiniKeyv3View
                 ' refresh. Later ones go through refreshSilentData.
                 _firstDeviceData = False
                 Exit Sub
-            Case 4, 6, 8, &H11, 19
+            Case TelleLorCMD.CMD_GET_CONFIG2, TelleLorCMD.CMD_GET_KEYCODES1, TelleLorCMD.CMD_GET_KEYCODES2, TelleLorCMD.CMD_GET_SHIFT_KEYCODES1, TelleLorCMD.CMD_GET_SHIFT_KEYCODES2
             Case Else
                 Exit Sub
         End Select
@@ -140,7 +140,7 @@ Public Class USBMiniKeyv3View
         Dim deviceData As TelleLorDeserializeData = telleLor4PDeserializer.deserialize(data)
         ' The debouncing value is taken only from a type 4 reply. Button1 writes it back
         ' unchanged, so saving keys does not reset it. It stays 0 until such a reply arrives.
-        If (data(0) And &H7F) = 4 Then
+        If (data(0) And &H7F) = TelleLorCMD.CMD_GET_CONFIG2 Then
             debauncingValue = deviceData.debaucingValue
         End If
         refreshData(deviceData)
@@ -354,7 +354,7 @@ Public Class USBMiniKeyv3View
     Public Function SerializeDefautData() As Byte()
         Dim Output() As Byte
         ReDim Output(ENDPOINT_DATA_SIZE)
-        Output(1) = 1 'cmd
+        Output(1) = TelleLorCMD.CMD_SET_CONFIG1 'cmd
         ' For example, 1 Xor 255 = 254.
         Output(ENDPOINT_DATA_SIZE) = Output(1) Xor 255 ' InvCmd
 
@@ -377,7 +377,7 @@ Public Class USBMiniKeyv3View
     Public Function SerializeDefautData2() As Byte()
         Dim Output() As Byte
         ReDim Output(ENDPOINT_DATA_SIZE)
-        Output(1) = 3 'cmd
+        Output(1) = TelleLorCMD.CMD_SET_CONFIG2 'cmd
         Output(ENDPOINT_DATA_SIZE) = Output(1) Xor 255 ' InvCmd
 
         Output(2) = 255
@@ -406,7 +406,7 @@ Public Class USBMiniKeyv3View
         Dim Output() As Byte
 
         ReDim Output(ENDPOINT_DATA_SIZE)
-        Output(1) = 5
+        Output(1) = TelleLorCMD.CMD_SET_KEYCODES1
 
         Output(ENDPOINT_DATA_SIZE) = Output(1) Xor 255 ' InvCmd
 
@@ -446,7 +446,7 @@ Public Class USBMiniKeyv3View
 
         ReDim Output(ENDPOINT_DATA_SIZE)
         ' Only the command and its inverse are set. Every other byte of this block stays 0.
-        Output(1) = 16
+        Output(1) = TelleLorCMD.CMD_SET_SHIFT_KEYCODES1
         Output(ENDPOINT_DATA_SIZE) = Output(1) Xor 255 ' InvCmd
 
         Return Output

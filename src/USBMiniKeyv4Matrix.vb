@@ -62,7 +62,7 @@ Public Class USBMiniKeyv4Matrix
                 End If
                 ' Waits at most 200 ms for the answer to this key's request.
                 deviceData = _myDev.Read(200)
-                If Not (deviceData.Status = 0) Then
+                If Not (deviceData.Status = HidLibrary.HidDeviceData.ReadStatus.Success) Then
                     Return False 'Failed Read
                 End If
                 ' The reply carries the modifier in byte 3 and the key code in byte 4, the same

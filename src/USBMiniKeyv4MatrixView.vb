@@ -161,7 +161,7 @@ Public Class USBMiniKeyv4MatrixView
 
         ' The reply type is in the low seven bits. The top bit is ignored.
         Select Case (data(0) And &H7F)
-            Case 2
+            Case TelleLorCMD.CMD_GET_CONFIG
                 done = True
                 ' The mode sits in bits 5 and 6 of byte 1. For example, &H40 >> 5 = 2, And 3 = 2,
                 ' which is the third list entry. Only 0 to 2 have an entry in ComboBoxMode.
@@ -174,13 +174,13 @@ Public Class USBMiniKeyv4MatrixView
                 Array.Copy(data, lastDeviceData, lastDeviceData.Count)
                 _firstDeviceData = False
 
-            Case 4, 6, 8, 17, 19
+            Case TelleLorCMD.CMD_GET_CONFIG2, TelleLorCMD.CMD_GET_KEYCODES1, TelleLorCMD.CMD_GET_KEYCODES2, TelleLorCMD.CMD_GET_SHIFT_KEYCODES1, TelleLorCMD.CMD_GET_SHIFT_KEYCODES2
                 done = True
                 deserData = telleLor4PDeserializer.deserialize(data)
 
                 ' Only the type 4 reply sets the debounce value. It is sent back unchanged on
                 ' save.
-                If (data(0) And &H7F) = 4 Then
+                If (data(0) And &H7F) = TelleLorCMD.CMD_GET_CONFIG2 Then
                     debauncingValue = deserData.debaucingValue
                 End If
 
@@ -441,7 +441,7 @@ Public Class USBMiniKeyv4MatrixView
         Dim data(32) As Byte
 
         'convert to data to byte array
-        data(1) = 1
+        data(1) = TelleLorCMD.CMD_SET_CONFIG
         ' Command at index 1 and its complement at index 32, one byte later than in the HidReport
         ' layout where they sit at 0 and 31. Example: 1 Xor &HFF = &HFE.
         data(ENDPOINT_DATA_SIZE) = data(1) Xor &HFF
@@ -465,7 +465,7 @@ Public Class USBMiniKeyv4MatrixView
 
     Public Function SerializeDefautData2() As Byte()
         Dim data(32) As Byte
-        data(1) = 3
+        data(1) = TelleLorCMD.CMD_SET_CONFIG2
         data(ENDPOINT_DATA_SIZE) = data(1) Xor &HFF
 
         data(2) = &HFF
@@ -494,7 +494,7 @@ Public Class USBMiniKeyv4MatrixView
     Private Function SerializeDefaultKeyCodes1() As Byte()
         Dim data(32) As Byte
 
-        data(1) = 5
+        data(1) = TelleLorCMD.CMD_SET_KEYCODES1
         data(ENDPOINT_DATA_SIZE) = data(1) Xor &HFF
 
         'left
@@ -549,7 +549,7 @@ Public Class USBMiniKeyv4MatrixView
 
     Private Function SerializeDefaultShiftKeyCodes1() As Byte()
         Dim data(32) As Byte
-        data(1) = 16
+        data(1) = TelleLorCMD.CMD_SET_SHIFT_KEYCODES1
         data(ENDPOINT_DATA_SIZE) = data(1) Xor &HFF
 
         Return data

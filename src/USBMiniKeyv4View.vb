@@ -354,7 +354,7 @@ Public Class USBMiniKeyv4View
         If IsNothing(_myDev._myDev) Then Exit Sub
         If _myDev._myDev.IsOpen = False Then Exit Sub
 
-        ReDim sendData(32)
+        ReDim sendData(ENDPOINT_DATA_SIZE)
 
         sendData = SerializeDefautData()
         _myDev._myDev.Write(sendData)
@@ -382,10 +382,10 @@ Public Class USBMiniKeyv4View
     ''' example, &amp;H01 gives a check of &amp;HFE.
     ''' </summary>
     Public Function SerializeDefautData() As Byte()
-        Dim returnData(32) As Byte
+        Dim returnData(ENDPOINT_DATA_SIZE) As Byte
 
-        returnData(1) = &H1
-        returnData(32) = returnData(1) Xor &HFF
+        returnData(1) = TelleLorCMD.CMD_SET_CONFIG1
+        returnData(ENDPOINT_DATA_SIZE) = returnData(1) Xor &HFF
         returnData(2) = 32
         returnData(3) = 255
         returnData(4) = 255
@@ -402,9 +402,9 @@ Public Class USBMiniKeyv4View
     End Function
 
     Public Function SerializeDefautData2() As Byte()
-        Dim returnData(32) As Byte
-        returnData(1) = &H3
-        returnData(32) = returnData(1) Xor &HFF
+        Dim returnData(ENDPOINT_DATA_SIZE) As Byte
+        returnData(1) = TelleLorCMD.CMD_SET_CONFIG2
+        returnData(ENDPOINT_DATA_SIZE) = returnData(1) Xor &HFF
         returnData(2) = &HFF
         returnData(3) = &HFF
         returnData(4) = &HFF
@@ -427,9 +427,9 @@ Public Class USBMiniKeyv4View
     End Function
 
     Private Function SerializeDefaultKeyCodes1() As Byte()
-        Dim returnData(32) As Byte
-        returnData(1) = &H5
-        returnData(32) = returnData(1) Xor &HFF
+        Dim returnData(ENDPOINT_DATA_SIZE) As Byte
+        returnData(1) = TelleLorCMD.CMD_SET_KEYCODES1
+        returnData(ENDPOINT_DATA_SIZE) = returnData(1) Xor &HFF
         returnData(2) = &H0
         returnData(3) = &H52
         returnData(4) = &H0
@@ -464,9 +464,9 @@ Public Class USBMiniKeyv4View
     ''' zero.
     ''' </summary>
     Private Function SerializeDefaultShiftKeyCodes1() As Byte()
-        Dim returnData(32) As Byte
-        returnData(1) = &H10
-        returnData(32) = returnData(1) Xor &HFF
+        Dim returnData(ENDPOINT_DATA_SIZE) As Byte
+        returnData(1) = TelleLorCMD.CMD_SET_SHIFT_KEYCODES1
+        returnData(ENDPOINT_DATA_SIZE) = returnData(1) Xor &HFF
         Return returnData
     End Function
 

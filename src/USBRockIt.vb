@@ -44,7 +44,7 @@ Public Class USBRockIt
                 If Not _myDev.Write(toWrite) Then Return False
                 repDat = _myDev.Read(200)
                 ' A failed read stops the loop; earlier keys keep new values, later ones old.
-                If repDat.Status <> 0 Then Return False
+                If repDat.Status <> HidLibrary.HidDeviceData.ReadStatus.Success Then Return False
                 ' Reply bytes 3 and 4 match where writeKey puts modifier and key code.
                 _keyValues(i) = New keyValue(repDat.Data(3), repDat.Data(4))
             Next

@@ -306,7 +306,7 @@ Public Class TelleLor4P
         data = AllAutoFireOFFAllNAButtons()
         ' Byte 1 is set after the copy and overrides the value taken from lastDeviceData(0). The
         ' other Write calls also put 1 here, while the identify request sends 0.
-        data(1) = 1
+        data(1) = TelleLorCMD.CMD_SET_CONFIG1
         If Not _modelWatched.Write(data) Then
             MsgBox(String.Format(Form1.lenguageDictionary("detectionFailedText")), MsgBoxStyle.Exclamation, String.Format(Form1.lenguageDictionary("detectionFailedTitle")))
             Exit Sub
@@ -493,7 +493,7 @@ Public Class TelleLor4P
         Dim data As Byte()
         Try
             data = telleLor4PSerializer.serializeConfig1(deviceDesesializedData)
-            data(1) = 1
+            data(1) = TelleLorCMD.CMD_SET_CONFIG1
             writeDeviceConfig = _modelWatched.Write(data)
         Catch ex As Exception
             writeDeviceConfig = False
@@ -508,7 +508,7 @@ Public Class TelleLor4P
         If Not _modelWatched.IsOpen Then Exit Sub
         Dim data(ENDPOINT_DATA_SIZE) As Byte
         data = SerializeDefautData()
-        data(1) = &H1
+        data(1) = TelleLorCMD.CMD_SET_CONFIG1
         _modelWatched.Write(data)
     End Sub
 
@@ -557,7 +557,7 @@ Public Class TelleLor4P
         Dim data(ENDPOINT_DATA_SIZE) As Byte
         ' This uses the same zeroed 33-byte buffer as the other writes. Byte 1 stays 0 where
         ' configuration writes put 1.
-        data(1) = &H0
+        data(1) = TelleLorCMD.CMD_IDENTIFY
         _modelWatched.Write(data)
     End Sub
 

@@ -10,7 +10,7 @@ Public Class telleLor4PDeserializer
         ' through with every field at its default and no Valid flag set.
         Select Case (data(0) And 127)
             'general config + buttons 0-15, autofire
-            Case &H2
+            Case TelleLorCMD.CMD_GET_CONFIG1
                 ReDim returnObj.autoFireEnabled(3)
                 ' Byte 1: bits 0-3 enable autofire per player, bit 5 is the initial enable/disable
                 ' option, and bits 6 and 7 map the P1 and P2 POV to analog.
@@ -91,7 +91,7 @@ Public Class telleLor4PDeserializer
                 returnObj.firmVersion = Chr(data(29)) & Chr(data(30)) & Chr(data(31))
                 returnObj.config1Valid = True
 
-            Case &H4
+            Case TelleLorCMD.CMD_GET_CONFIG2
                 ReDim returnObj.buttonJoysActivated(3, 15)
                 ReDim returnObj.buttonKeybActivated(3, 15)
                 Dim i As Integer
@@ -132,7 +132,7 @@ Public Class telleLor4PDeserializer
                 returnObj.shiftKey = data(18)
                 returnObj.config2Valid = True
 
-            Case &H6
+            Case TelleLorCMD.CMD_GET_KEYCODES1
                 ' Only the row for this packet's player gets filled; the other three rows stay
                 ' Nothing.
                 ReDim returnObj.keycodes(3, 14)
@@ -147,7 +147,7 @@ Public Class telleLor4PDeserializer
 
                 returnObj.keycodes1Valid = True
 
-            Case &H8
+            Case TelleLorCMD.CMD_GET_KEYCODES2
                 ReDim returnObj.keycodes(3, 14)
                 Dim j As Integer
                 For j = 0 To 14
@@ -158,7 +158,7 @@ Public Class telleLor4PDeserializer
 
                 returnObj.keycodes2Valid = True
 
-            Case &HA
+            Case TelleLorCMD.CMD_GET_KEYCODES3
                 ReDim returnObj.keycodes(3, 14)
                 Dim j As Integer
                 For j = 0 To 14
@@ -169,7 +169,7 @@ Public Class telleLor4PDeserializer
 
                 returnObj.keycodes3Valid = True
 
-            Case &HC
+            Case TelleLorCMD.CMD_GET_KEYCODES4
                 ReDim returnObj.keycodes(3, 14)
                 Dim j As Integer
                 For j = 0 To 14
@@ -183,7 +183,7 @@ Public Class telleLor4PDeserializer
             ' Odd types 0x11-0x17 carry the shifted codes for players 0-3, matching the even types
             ' 0x06-0x0C. Only the shift fields are written into new objects here, so normal codes
             ' from another packet are not carried over.
-            Case &H11
+            Case TelleLorCMD.CMD_GET_SHIFT_KEYCODES1
                 ReDim returnObj.keycodes(3, 14)
                 Dim j As Integer
                 For j = 0 To 14
@@ -194,7 +194,7 @@ Public Class telleLor4PDeserializer
 
                 returnObj.shiftKeycodes1Valid = True
 
-            Case &H13
+            Case TelleLorCMD.CMD_GET_SHIFT_KEYCODES2
                 ReDim returnObj.keycodes(3, 14)
                 Dim j As Integer
                 For j = 0 To 14
@@ -205,7 +205,7 @@ Public Class telleLor4PDeserializer
 
                 returnObj.shiftKeycodes2Valid = True
 
-            Case &H15
+            Case TelleLorCMD.CMD_GET_SHIFT_KEYCODES3
                 ReDim returnObj.keycodes(3, 14)
                 Dim j As Integer
                 For j = 0 To 14
@@ -216,7 +216,7 @@ Public Class telleLor4PDeserializer
 
                 returnObj.shiftKeycodes3Valid = True
 
-            Case &H17
+            Case TelleLorCMD.CMD_GET_SHIFT_KEYCODES4
                 ReDim returnObj.keycodes(3, 14)
                 Dim j As Integer
                 For j = 0 To 14

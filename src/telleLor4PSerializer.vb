@@ -15,7 +15,7 @@ Public Class telleLor4PSerializer
             Return ret
         End If
         ret(0) = 0
-        ret(1) = 1
+        ret(1) = TelleLorCMD.CMD_SET_CONFIG1
         ' The check byte is computed from ret(1), so it must come after the command byte is
         ' set. For command 1 it is 0xFE (254). Dim ret(32) gives 33 bytes, indices 0 to 32.
         ret(32) = CByte(ret(1) Xor &HFF)
@@ -165,7 +165,7 @@ Public Class telleLor4PSerializer
         ' deserializedData is read without a Nothing check here, so callers must pass an
         ' object.
         ret(0) = 0
-        ret(1) = 3
+        ret(1) = TelleLorCMD.CMD_SET_CONFIG2
         ret(32) = CByte(ret(1) Xor &HFF)
 
         For provIndex As Integer = 0 To 3
@@ -332,7 +332,7 @@ Public Class telleLor4PSerializer
     Public Shared Function serializeKeyCodes1(ByVal deviceDesesializedData As TelleLorDeserializeData) As Byte()
         Dim ret(32) As Byte
         ret(0) = 0
-        ret(1) = 5
+        ret(1) = TelleLorCMD.CMD_SET_KEYCODES1
         ret(32) = CByte(ret(1) Xor &HFF)
 
         ' 15 entries of two bytes fill bytes 2 to 31 exactly, up to the check byte at 32.
@@ -350,7 +350,7 @@ Public Class telleLor4PSerializer
     Public Shared Function serializeKeyCodes2(ByVal deviceDesesializedData As TelleLorDeserializeData) As Byte()
         Dim ret(32) As Byte
         ret(0) = 0
-        ret(1) = 7
+        ret(1) = TelleLorCMD.CMD_SET_KEYCODES2
         ret(32) = CByte(ret(1) Xor &HFF)
 
         ' Same layout as serializeKeyCodes1, reading keycodes index 1.
@@ -370,7 +370,7 @@ Public Class telleLor4PSerializer
     Public Shared Function serializeShiftKeyCodes1(ByVal deviceDesesializedData As TelleLorDeserializeData) As Byte()
         Dim ret(32) As Byte
         ret(0) = 0
-        ret(1) = 16
+        ret(1) = TelleLorCMD.CMD_SET_SHIFT_KEYCODES1
         ret(32) = CByte(ret(1) Xor &HFF)
 
         For provIndex As Integer = 0 To 14
@@ -385,7 +385,7 @@ Public Class telleLor4PSerializer
     Public Shared Function serializeShiftKeyCodes2(ByVal deviceDesesializedData As TelleLorDeserializeData) As Byte()
         Dim ret(32) As Byte
         ret(0) = 0
-        ret(1) = 18
+        ret(1) = TelleLorCMD.CMD_SET_SHIFT_KEYCODES2
         ret(32) = CByte(ret(1) Xor &HFF)
         On Error Resume Next
 
