@@ -51,7 +51,7 @@ Public Class DaytonaUSB
             Dim aRepCarray(32) As Byte
             aRepCarray(0) = 0 ' Report id
             aRepCarray(1) = DaytonaUSBCMDs.CMD_SET_CFG_DAYTONA_SHIFT ' Command
-            aRepCarray(2) = CInt(_mode)
+            aRepCarray(2) = _mode
             ' The check byte for command 2 is 253.
             aRepCarray(32) = aRepCarray(1) Xor 255
             If _myDev.Write(aRepCarray) = False Then

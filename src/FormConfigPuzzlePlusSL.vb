@@ -81,7 +81,7 @@ Public Class FormConfigPuzzlePlusSL
     Public Shared Function DeserializeButtonConfig(buttonNumber As Integer, device As TelleLor2PSLDevice) As button2PSLConfig
         Dim config As New button2PSLConfig
         Dim bank As Integer = buttonNumber \ 8
-        Dim mask As Byte = CType(1 << (buttonNumber Mod 8), Byte)
+        Dim mask As Byte = 1 << (buttonNumber Mod 8)
         config.buttonNumber = buttonNumber
         config.na_nc = device.button_na_nc(bank) And mask
         config.joy_enabled = device.button_joy_enabled(bank) And mask

@@ -203,8 +203,8 @@ Public Class TelleLor2PATSAM
             ' never what gets written. 50 encodes as config(152)=0 and config(153)=50.
             devicePuzzle.autofire_pause_duration = &H32
             devicePuzzle.autofire_make_duration = &H32
-            config(152) = CByte(Fix(devicePuzzle.autofire_pause_duration / &H100))
-            config(153) = CByte(devicePuzzle.autofire_pause_duration Mod &H100)
+            config(152) = Fix(devicePuzzle.autofire_pause_duration / &H100)
+            config(153) = devicePuzzle.autofire_pause_duration Mod &H100
             config(154) = devicePuzzle.autofire_make_duration
             config(155) = devicePuzzle.revision
             ' CByte(True) is 255 and CByte(False) is 0. DeserializeConfigurationData tests
@@ -262,7 +262,7 @@ Public Class TelleLor2PATSAM
         report.ReportId = &H0
         report.Data(0) = TelleLorATSAMCMD.REQUEST_CONFIG_READ
         ' Only the low byte of the address is sent, so addresses 256 and above wrap around.
-        report.Data(1) = CByte(address And &HFF)
+        report.Data(1) = address And &HFF
         report.Data(2) = 1
         commInUseSet()
         Try

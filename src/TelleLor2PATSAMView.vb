@@ -71,7 +71,7 @@ Public Class TelleLor2PATSAMView
 
                         ' Index 4 shows "1" and index 12 shows "9". Indices 13 and 14 get a
                         ' leading "1" and smaller font, giving "10" and "11".
-                        newButton1.Text += CType(Chr(48 + ((loopCount - 3) Mod 10)), String)
+                        newButton1.Text += Chr(48 + ((loopCount - 3) Mod 10))
                 End Select
                 newButton1.FlatStyle = FlatStyle.Flat
                 Me.Controls.Add(newButton1)
@@ -111,7 +111,7 @@ Public Class TelleLor2PATSAMView
                             newButton2.Font = New Font("Arial", 6.5, FontStyle.Bold)
                             newButton2.Text = "1"
                         End If
-                        newButton2.Text += CType(Chr(48 + ((loopCount - 3) Mod 10)), String)
+                        newButton2.Text += Chr(48 + ((loopCount - 3) Mod 10))
                 End Select
                 newButton2.FlatStyle = FlatStyle.Flat
                 Me.Controls.Add(newButton2)
@@ -357,7 +357,7 @@ Public Class TelleLor2PATSAMView
 
     Private Sub checkJoystick1ButtonsVisibility()
         ' Player 1 buttons stay visible while either joystick 1 or keyboard output is on.
-        Dim isVisible As Boolean = CType(IIf(Me.deviceConfig.deviceConfig.joystick1Enabled Or Me.deviceConfig.deviceConfig.keyboardEnabled, True, False), Boolean)
+        Dim isVisible As Boolean = IIf(Me.deviceConfig.deviceConfig.joystick1Enabled Or Me.deviceConfig.deviceConfig.keyboardEnabled, True, False)
 
         For loopCount = 0 To 14
             Me.ChkPOV1.Visible = isVisible
@@ -367,7 +367,7 @@ Public Class TelleLor2PATSAMView
     End Sub
 
     Private Sub checkJoystick2ButtonsVisibility()
-        Dim isVisible As Boolean = CType(IIf(Me.deviceConfig.deviceConfig.joystick2Enabled Or Me.deviceConfig.deviceConfig.keyboardEnabled, True, False), Boolean)
+        Dim isVisible As Boolean = IIf(Me.deviceConfig.deviceConfig.joystick2Enabled Or Me.deviceConfig.deviceConfig.keyboardEnabled, True, False)
         Me.ChkPOV2.Visible = isVisible
 
         For loopCount = 0 To 14
@@ -421,8 +421,8 @@ Public Class TelleLor2PATSAMView
         ' Each settings byte holds 8 buttons. For example, button 21 gives bank 2 and mask &H20.
         ' Clearing uses mask Xor &HFF so only that bit drops and the other seven buttons keep
         ' their state.
-        Dim bank As Integer = Math.Floor(CType(buttConfig.buttonNumber / 8, Double))
-        Dim mask As Byte = CType(1 << (buttConfig.buttonNumber Mod 8), Byte)
+        Dim bank As Integer = Math.Floor(buttConfig.buttonNumber / 8)
+        Dim mask As Byte = 1 << (buttConfig.buttonNumber Mod 8)
         If buttConfig.autofire Then
             deviceConfig.autofire_config(bank) = deviceConfig.autofire_config(bank) Or mask
         Else

@@ -10,8 +10,7 @@ Partial Public Class TelleLor2PKey
     ''' </summary>
     Private Const ENDPOINT_DATA_SIZE As Integer = 32
     ''' <summary>
-    ''' This is the divisor in calculatePauseDuration. calculateFiresPerSecond uses a literal 3, so
-    ''' change both together.
+    ''' This is the divisor in calculateFiresPerSecond and calculatePauseDuration.
     ''' </summary>
     Private Const BUTTON_AUTOFIRE_STEP As Single = 3
 
@@ -461,10 +460,8 @@ Partial Public Class TelleLor2PKey
             'it may be an error.
             Return -1
         End If
-        ' The 3 here must match BUTTON_AUTOFIRE_STEP. With makeDuration 17 and pause 16: 1000 / 33
-        ' / 3 = 10.1, and Fix gives 10. The guard only covers both values being zero.
-        Dim fires As Integer = Fix(1000 / (pauseDelay + makeDuration) / 3)
-        Return fires
+        ' With makeDuration 17 and pause 16: 1000 / 33 / 3 = 10.1, and Fix gives 10. The guard only covers both values being zero.
+        Return Fix(1000 / (pauseDelay + makeDuration) / BUTTON_AUTOFIRE_STEP)
     End Function
 
     Private Sub refreshLblFiresPerSecond()
@@ -479,8 +476,7 @@ Partial Public Class TelleLor2PKey
 
         ' Inverse of calculateFiresPerSecond. With makeDuration 17 and 10 fires per second: 1000 /
         ' 3 / 10 - 17 = 16.3, and Fix gives 16.
-        Dim pause As Integer = Fix(1000 / BUTTON_AUTOFIRE_STEP / FiresPerSecond - makeDuration)
-        Return pause
+        Return Fix(1000 / BUTTON_AUTOFIRE_STEP / FiresPerSecond - makeDuration)
     End Function
 
     Public Sub SetToolTip(ByVal tt As ToolTip, ByVal message As String)

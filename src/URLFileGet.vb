@@ -15,11 +15,9 @@ Module URLFileGet
     Function getString(remoteUri As String) As String
 
         Dim myWebClient As New WebClient()
-        Dim result As String
 
         myWebClient.Credentials = New NetworkCredential()
-        result = myWebClient.DownloadString(remoteUri)
-        Return result
+        Return myWebClient.DownloadString(remoteUri)
     End Function
     Sub vbUnZip(aZipFile As String, destPath As String)
         ' This throws rather than overwrite if an extracted file already exists under destPath.

@@ -91,7 +91,7 @@ Public Class USBBU0836XView
         For code As Integer = 0 To &HFF
             Dim key As New keyValue
             key.modifierMode = 0
-            key.keyCode = CByte(code)
+            key.keyCode = code
             If key.keyString <> Nothing Then
                 keyCodes.Add(key)
             End If

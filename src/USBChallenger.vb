@@ -29,7 +29,7 @@ Public Class USBChallenger
 
         ' Axis n maps to bit n-1, so axis 3 gives 4; numbers below 1 round to 0 and change
         ' nothing.
-        Dim axeValue As Byte = CByte(Math.Pow(2, axeNumber - 1))
+        Dim axeValue As Byte = Math.Pow(2, axeNumber - 1)
 
         If enabled Then
             _axes_disabled = _axes_disabled Or axeValue
@@ -46,7 +46,7 @@ Public Class USBChallenger
             Return False
         End If
 
-        Dim axeValue As Byte = CByte(Math.Pow(2, axeNumber - 1))
+        Dim axeValue As Byte = Math.Pow(2, axeNumber - 1)
 
         ' A set bit means the axis is enabled.
         If (_axes_disabled And axeValue) Then

@@ -258,7 +258,7 @@ Public Class USBMaximum
 
             ' The raw byte is kept as a USBMaximumModes value and returned as the
             ' MidaNexBoardModes value with the same number.
-            _mode = CInt(hidData.Data(2))
+            _mode = hidData.Data(2)
             Return CType(_mode, MidaNexBoardModes)
         Catch ex As Exception
         End Try
@@ -279,7 +279,7 @@ Public Class USBMaximum
             ' For this command the inverted check byte sits at index 2, ahead of the mode at
             ' index 3: &H19 Xor &HFF = &HE6.
             arr(2) = arr(1) Xor &HFF
-            arr(3) = CInt(aMode)
+            arr(3) = aMode
 
             If Not _myDev.Write(arr) Then Return False
 
@@ -627,7 +627,7 @@ Public Class USBMaximum4
                 Return MidaNexBoardModes.MODE_64_BUTTONS
             End If
 
-            _mode = CInt(hidData.Data(2))
+            _mode = hidData.Data(2)
             Return CType(_mode, MidaNexBoardModes)
 
         Catch ex As Exception
@@ -649,7 +649,7 @@ Public Class USBMaximum4
             arr(1) = &H19  ' write Board Mode comand
             ' Check byte at index 2, mode at index 3: &H19 Xor &HFF = &HE6.
             arr(2) = arr(1) Xor &HFF
-            arr(3) = CInt(aMode)
+            arr(3) = aMode
 
             If Not _myDev.Write(arr) Then Return False
 

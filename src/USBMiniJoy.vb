@@ -79,7 +79,7 @@ Public Class USBMiniJoy
             request(7) = _ROT_ENC_MAX_ACCUM_COUNT
             ' The last byte carries the command byte inverted, so &H10 gives &HEF; the read
             ' request leaves it zero.
-            request(32) = CByte(request(1) Xor &HFF)
+            request(32) = request(1) Xor &HFF
 
             If Not _myDev.Write(request) Then
                 Return False

@@ -38,8 +38,7 @@ Public Class USBMiniKeySL
         Get
             ' This returns the cached array itself, so changes by the caller alter the stored
             ' keys.
-            Dim rval = _keyValues
-            Return rval
+            Return _keyValues
         End Get
     End Property
 
@@ -77,7 +76,7 @@ Public Class USBMiniKeySL
 
                 ' The reply carries the modifier in byte 3 and the key code in byte 4, the same
                 ' places writeKey uses.
-                _keyValues(i) = New keyValue(CType(rtn.Data(3), Byte), CType(rtn.Data(4), Byte))
+                _keyValues(i) = New keyValue(rtn.Data(3), rtn.Data(4))
 
             Next
         Catch ex As Exception

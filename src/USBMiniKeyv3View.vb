@@ -711,7 +711,7 @@ Public Class USBMiniKeyv3View
         If (newDeserData.config2Valid) Then
             For i = 0 To 1
                 For j = 0 To 12
-                    _keyValues(keypos).active = CType(newDeserData.buttonKeybActivated(i, j), Byte)
+                    _keyValues(keypos).active = newDeserData.buttonKeybActivated(i, j)
                     keypos = keypos + 1
                 Next
             Next

@@ -808,7 +808,6 @@ Public Class USBMiniKeyv4View
     ''' </summary>
     Private Sub setInputProperties(aInpIndex As Integer)
         Dim myModifierValue As Byte = 0
-        Dim keyIndex As Integer
 
         If aInpIndex < 0 Then Exit Sub
 
@@ -893,7 +892,6 @@ Public Class USBMiniKeyv4View
     ''' </summary>
     Private Sub ComboKeys_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboKeys.SelectedIndexChanged
         Dim iSel As Integer
-        Dim comboKeyIndex As Integer
 
         iSel = ComboInputs.SelectedIndex
 

@@ -174,10 +174,8 @@ Public Class USBRockItView
         ' When no LibUsb handle was found, a filter is installed for a fixed VID/PID and this
         ' revision in four upper-case hex digits, e.g. "REV_0101" for &H101.
         If IsNothing(MyUsbDevice) Then
-            Dim r As Boolean
-            r = libusb0.LibUSBInstallFilter("VID_FFFF.PID_FFA5.REV_" + _myDev._myDev.Attributes.Version.ToString("X4").ToUpper)
             ' On success End terminates the whole application at once.
-            If r = True Then
+            If libusb0.LibUSBInstallFilter("VID_FFFF.PID_FFA5.REV_" + _myDev._myDev.Attributes.Version.ToString("X4").ToUpper) Then
                 End
             End If
         End If

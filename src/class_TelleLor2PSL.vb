@@ -228,13 +228,11 @@ Public Class TelleLor2PSL
 
     Public Function StoreConfigurationData() As Boolean
         Dim tmpbyte As System.IntPtr
-        Dim ret As Boolean
         Dim packet As UsbSetupPacket
         ' This request is sent on its own, after WriteConfigurationData. Writing the bytes does
         ' not issue it.
         packet = New UsbSetupPacket(&H40, &H92, 0, 0, 0)
-        ret = Me._myDevWrapped.ControlTransfer(packet, tmpbyte, 0, Nothing)
-        Return ret
+        Return Me._myDevWrapped.ControlTransfer(packet, tmpbyte, 0, Nothing)
     End Function
 
     Public Function ReadJoystickData() As Byte()

@@ -3,11 +3,11 @@
 ''' code for the shifted case. Only _keyCode affects keyString.
 ''' </summary>
 Public Class keyValue4
-    Protected Friend _modifierMode As Byte = CByte(0)
-    Protected Friend _keyCode As Byte = CByte(0)
+    Protected Friend _modifierMode As Byte = 0
+    Protected Friend _keyCode As Byte = 0
     Protected Friend _active As Boolean = False
-    Protected Friend _modifierShiftMode As Byte = CByte(0)
-    Protected Friend _shiftKeyCode As Byte = CByte(0)
+    Protected Friend _modifierShiftMode As Byte = 0
+    Protected Friend _shiftKeyCode As Byte = 0
     Protected Friend _noMultimediaKeys As Boolean = False
 
     Sub New()

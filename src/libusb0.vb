@@ -190,7 +190,6 @@ Module libusb0
 
             '2.- Ejecutamos el instalador de libusb
             Dim processStartInfo As New ProcessStartInfo()
-            Dim proc As New System.Diagnostics.Process()
 
             With processStartInfo
                 ' Shell execute must be on for the "runas" verb to ask for elevation. If the user

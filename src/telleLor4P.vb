@@ -203,8 +203,7 @@ Public Class TelleLor4P
         Else
             ' Rate = 1000 / (pause + make) / 3, truncated. Pause 100 and make 11 give 1000 / 111 /
             ' 3 = 3.003, so 3. When both are zero it returns -1 instead of dividing by zero.
-            Dim tmp As Integer = Fix(1000 / (pauseDelay + Me.makeDuration) / BUTTON_AUTOFIRE_STEP)
-            Return tmp
+            Return Fix(1000 / (pauseDelay + Me.makeDuration) / BUTTON_AUTOFIRE_STEP)
         End If
     End Function
 
@@ -217,12 +216,10 @@ Public Class TelleLor4P
     End Sub
 
     Public Function calculatePauseDuration(ByVal FiresPerSecond As Integer) As Integer
-        Dim tmp As Integer
         ' This is the inverse of calculateFiresPerSecond and uses the same divisor and
         ' makeDuration. With make 0, a rate of 17 gives 333.33 / 17 = 19.6, so 19. Reading 19 back
         ' gives 1000 / 19 / 3 = 17.5, so 17 again.
-        tmp = Fix((1000 / BUTTON_AUTOFIRE_STEP) / FiresPerSecond - Me.makeDuration)
-        Return tmp
+        Return Fix((1000 / BUTTON_AUTOFIRE_STEP) / FiresPerSecond - Me.makeDuration)
     End Function
 
     Public Sub SetToolTip(tt As ToolTip, message As String)
@@ -320,7 +317,6 @@ Public Class TelleLor4P
 
     Public Function AllAutoFireOFFAllNAButtons() As Byte()
         Dim raWData(ENDPOINT_DATA_SIZE) As Byte
-        Dim tmpdata(ENDPOINT_DATA_SIZE - 1) As Byte
         ' Write buffers are one byte longer than reports and shifted up by one, so read byte n
         ' goes to raWData(n + 1). The turbo bytes 11 to 13 below follow the same shift.
         For i = 0 To ENDPOINT_DATA_SIZE - 1 'duplicando valores originales a raWData
