@@ -110,7 +110,7 @@ Public Enum MidaNexBoardModes
 End Enum
 
 ''' <summary>
-''' Keyboard modifier bits, as ViewKeyboard and USBMiniKeyv3View write them as literals.
+''' Keyboard modifier bits, as ViewKeyboard and USBMiniKeyv3View write them.
 ''' </summary>
 Public Enum TelleLorModifier As Byte
     USB_PUZZLE_CTRL_L = &H1

@@ -521,9 +521,9 @@ Public Class USBMiniKeyv3View
 
         If (CheckLC.Checked) Then
             If (CheckShiftMode.Checked) Then
-                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or 1)
+                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or TelleLorModifier.USB_PUZZLE_CTRL_L)
             Else
-                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or 1)
+                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_CTRL_L)
             End If
         Else
             If (CheckShiftMode.Checked) Then
@@ -541,9 +541,9 @@ Public Class USBMiniKeyv3View
         On Error Resume Next
         If (CheckLS.Checked) Then
             If (CheckShiftMode.Checked) Then
-                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or &H2)
+                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or TelleLorModifier.USB_PUZZLE_SHIFT_L)
             Else
-                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or &H2)
+                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_SHIFT_L)
             End If
         Else
             If (CheckShiftMode.Checked) Then
@@ -561,9 +561,9 @@ Public Class USBMiniKeyv3View
         On Error Resume Next
         If (CheckLA.Checked) Then
             If (CheckShiftMode.Checked) Then
-                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or &H4)
+                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or TelleLorModifier.USB_PUZZLE_ALT_L)
             Else
-                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or &H4)
+                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_ALT_L)
             End If
         Else
             If (CheckShiftMode.Checked) Then
@@ -581,9 +581,9 @@ Public Class USBMiniKeyv3View
         On Error Resume Next
         If (CheckLG.Checked) Then
             If (CheckShiftMode.Checked) Then
-                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or &H8)
+                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or TelleLorModifier.USB_PUZZLE_GUI_L)
             Else
-                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or &H8)
+                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_GUI_L)
             End If
         Else
             If (CheckShiftMode.Checked) Then
@@ -601,9 +601,9 @@ Public Class USBMiniKeyv3View
         On Error Resume Next
         If (CheckRC.Checked) Then
             If (CheckShiftMode.Checked) Then
-                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or &H10)
+                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or TelleLorModifier.USB_PUZZLE_CTRL_R)
             Else
-                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or &H10)
+                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_CTRL_R)
             End If
         Else
             If (CheckShiftMode.Checked) Then
@@ -622,9 +622,9 @@ Public Class USBMiniKeyv3View
         On Error Resume Next
         If (CheckRS.Checked) Then
             If (CheckShiftMode.Checked) Then
-                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or &H20)
+                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or TelleLorModifier.USB_PUZZLE_SHIFT_R)
             Else
-                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or &H20)
+                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_SHIFT_R)
             End If
         Else
             If (CheckShiftMode.Checked) Then
@@ -643,9 +643,9 @@ Public Class USBMiniKeyv3View
         On Error Resume Next
         If (CheckRA.Checked) Then
             If (CheckShiftMode.Checked) Then
-                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or &H40)
+                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or TelleLorModifier.USB_PUZZLE_ALT_R)
             Else
-                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or &H40)
+                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_ALT_R)
             End If
         Else
             If (CheckShiftMode.Checked) Then
@@ -664,9 +664,9 @@ Public Class USBMiniKeyv3View
         On Error Resume Next
         If (CheckRG.Checked) Then
             If (CheckShiftMode.Checked) Then
-                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or &H80)
+                _keyValues(ComboInputs.SelectedIndex).modifierShiftMode = (_keyValues(ComboInputs.SelectedIndex).modifierShiftMode Or TelleLorModifier.USB_PUZZLE_GUI_R)
             Else
-                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or &H80)
+                _keyValues(ComboInputs.SelectedIndex).modifierMode = (_keyValues(ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_GUI_R)
             End If
         Else
             If (CheckShiftMode.Checked) Then
@@ -792,42 +792,42 @@ Public Class USBMiniKeyv3View
             Next
         End If
         CheckActive.Checked = (_keyValues(aInpIndex).active <> 0)
-        If (modifier And 1) Then
+        If (modifier And TelleLorModifier.USB_PUZZLE_CTRL_L) Then
             CheckLC.Checked = True
         Else
             CheckLC.Checked = False
         End If
-        If (modifier And 2) Then
+        If (modifier And TelleLorModifier.USB_PUZZLE_SHIFT_L) Then
             CheckLS.Checked = True
         Else
             CheckLS.Checked = False
         End If
-        If (modifier And 4) Then
+        If (modifier And TelleLorModifier.USB_PUZZLE_ALT_L) Then
             CheckLA.Checked = True
         Else
             CheckLA.Checked = False
         End If
-        If (modifier And 8) Then
+        If (modifier And TelleLorModifier.USB_PUZZLE_GUI_L) Then
             CheckLG.Checked = True
         Else
             CheckLG.Checked = False
         End If
-        If (modifier And &H10) Then
+        If (modifier And TelleLorModifier.USB_PUZZLE_CTRL_R) Then
             CheckRC.Checked = True
         Else
             CheckRC.Checked = False
         End If
-        If (modifier And &H20) Then
+        If (modifier And TelleLorModifier.USB_PUZZLE_SHIFT_R) Then
             CheckRS.Checked = True
         Else
             CheckRS.Checked = False
         End If
-        If (modifier And &H40) Then
+        If (modifier And TelleLorModifier.USB_PUZZLE_ALT_R) Then
             CheckRA.Checked = True
         Else
             CheckRA.Checked = False
         End If
-        If (modifier And &H80) Then
+        If (modifier And TelleLorModifier.USB_PUZZLE_GUI_R) Then
             CheckRG.Checked = True
         Else
             CheckRG.Checked = False

@@ -127,42 +127,42 @@ Public Class ViewKeyboard
         ' One bit per modifier: &H1 LC, &H2 LS, &H4 LA, &H8 LG, &H10 RC, &H20 RS, &H40 RA, &H80
         ' RG. For example, &H22 shows Left Shift and Right Shift. Setting a check here fires its
         ' handler, which writes the same bit back, so the stored value does not change.
-        If (_keyValues(aInpIndex).modifierMode And &H1) Then
+        If (_keyValues(aInpIndex).modifierMode And TelleLorModifier.USB_PUZZLE_CTRL_L) Then
             CheckLC.Checked = True
         Else
             CheckLC.Checked = False
         End If
-        If (_keyValues(aInpIndex).modifierMode And &H2) Then
+        If (_keyValues(aInpIndex).modifierMode And TelleLorModifier.USB_PUZZLE_SHIFT_L) Then
             CheckLS.Checked = True
         Else
             CheckLS.Checked = False
         End If
-        If (_keyValues(aInpIndex).modifierMode And &H4) Then
+        If (_keyValues(aInpIndex).modifierMode And TelleLorModifier.USB_PUZZLE_ALT_L) Then
             CheckLA.Checked = True
         Else
             CheckLA.Checked = False
         End If
-        If (_keyValues(aInpIndex).modifierMode And &H8) Then
+        If (_keyValues(aInpIndex).modifierMode And TelleLorModifier.USB_PUZZLE_GUI_L) Then
             CheckLG.Checked = True
         Else
             CheckLG.Checked = False
         End If
-        If (_keyValues(aInpIndex).modifierMode And &H10) Then
+        If (_keyValues(aInpIndex).modifierMode And TelleLorModifier.USB_PUZZLE_CTRL_R) Then
             CheckRC.Checked = True
         Else
             CheckRC.Checked = False
         End If
-        If (_keyValues(aInpIndex).modifierMode And &H20) Then
+        If (_keyValues(aInpIndex).modifierMode And TelleLorModifier.USB_PUZZLE_SHIFT_R) Then
             CheckRS.Checked = True
         Else
             CheckRS.Checked = False
         End If
-        If (_keyValues(aInpIndex).modifierMode And &H40) Then
+        If (_keyValues(aInpIndex).modifierMode And TelleLorModifier.USB_PUZZLE_ALT_R) Then
             CheckRA.Checked = True
         Else
             CheckRA.Checked = False
         End If
-        If (_keyValues(aInpIndex).modifierMode And &H80) Then
+        If (_keyValues(aInpIndex).modifierMode And TelleLorModifier.USB_PUZZLE_GUI_R) Then
             CheckRG.Checked = True
         Else
             CheckRG.Checked = False
@@ -244,7 +244,7 @@ Public Class ViewKeyboard
         End If
         On Error Resume Next
         If (CheckLC.Checked) Then
-            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or &H1
+            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_CTRL_L
         Else
             ' Each clear mask is the bit inverted within 8 bits; &H23 And &HFE gives &H22. It also
             ' drops anything above bit 7.
@@ -258,7 +258,7 @@ Public Class ViewKeyboard
         End If
         On Error Resume Next
         If (CheckLS.Checked) Then
-            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or &H2
+            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_SHIFT_L
         Else
             _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode And &HFD
         End If
@@ -270,7 +270,7 @@ Public Class ViewKeyboard
         End If
         On Error Resume Next
         If (CheckLA.Checked) Then
-            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or &H4
+            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_ALT_L
         Else
             _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode And &HFB
         End If
@@ -282,7 +282,7 @@ Public Class ViewKeyboard
         End If
         On Error Resume Next
         If (CheckLG.Checked) Then
-            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or &H8
+            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_GUI_L
         Else
             _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode And &HF7
         End If
@@ -294,7 +294,7 @@ Public Class ViewKeyboard
         End If
         On Error Resume Next
         If (CheckRC.Checked) Then
-            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or &H10
+            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_CTRL_R
         Else
             _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode And &HEF
         End If
@@ -306,7 +306,7 @@ Public Class ViewKeyboard
         End If
         On Error Resume Next
         If (CheckRS.Checked) Then
-            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or &H20
+            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_SHIFT_R
         Else
             _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode And &HDF
         End If
@@ -318,7 +318,7 @@ Public Class ViewKeyboard
         End If
         On Error Resume Next
         If (CheckRA.Checked) Then
-            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or &H40
+            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_ALT_R
         Else
             _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode And &HBF
         End If
@@ -330,7 +330,7 @@ Public Class ViewKeyboard
         End If
         On Error Resume Next
         If (CheckRG.Checked) Then
-            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or &H80
+            _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode Or TelleLorModifier.USB_PUZZLE_GUI_R
         Else
             _keyValues(Me.ComboInputs.SelectedIndex).modifierMode = _keyValues(Me.ComboInputs.SelectedIndex).modifierMode And &H7F
         End If
