@@ -6,7 +6,7 @@ Public Class MidaNexBoardView
     Dim _firstDeviceData As Boolean
     Dim _artWorkOptions As MediaOptions
 
-    Private Sub MiniAnalogView_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub MidaNexBoardView_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         'languaje strings
         Me.ChkAxe1.Text = String.Format(Form1.lenguageDictionary("USBMiniAnalogAxeDesc1"))
         Me.ChkAxe2.Text = String.Format(Form1.lenguageDictionary("USBMiniAnalogAxeDesc2"))

@@ -58,7 +58,7 @@ Partial Public Class TelleLor2PKey
     Dim debauncingValue As Integer = 0
 
 
-    Private Sub TelleLor2P_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub TelleLor2PKey_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim joystickPosition As Integer
         Size = New System.Drawing.Size(680, 373)
 

@@ -20,7 +20,7 @@ Public Class USBPS3View
 	''' Item order must stay none, left, right, because SelectedIndex is used as the
 	''' POVMappingModes value.
 	''' </summary>
-	Private Sub MiniAnalogView_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+	Private Sub USBPS3View_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 		Me.ChkAxe1.Text = String.Format(Form1.lenguageDictionary("USBMiniAnalogAxeDesc1"))	 'Eje X
 		Me.ChkAxe2.Text = String.Format(Form1.lenguageDictionary("USBMiniAnalogAxeDesc2"))	 'Eje Y
 		Me.ChkAxe3.Text = String.Format(Form1.lenguageDictionary("USBMiniAnalogAxeDesc3"))	 'Eje Z

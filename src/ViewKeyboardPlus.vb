@@ -1,6 +1,6 @@
 Public Class ViewKeyboardPlus
     Dim keyCodes As New ArrayList
-    Private Sub ViewKeyboard_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub ViewKeyboardPlus_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim i As Integer
         Try
             ' Each of the 30 slots gets its own keyValue4 before refreshData or any handler writes
