@@ -460,7 +460,8 @@ Partial Public Class TelleLor2PKey
             'it may be an error.
             Return -1
         End If
-        ' With makeDuration 17 and pause 16: 1000 / 33 / 3 = 10.1, and Fix gives 10. The guard only covers both values being zero.
+        ' With makeDuration 17 and pause 16: 1000 / 33 / 3 = 10.1, and Fix gives 10. The guard only
+        ' covers both values being zero.
         Return Fix(1000 / (pauseDelay + makeDuration) / BUTTON_AUTOFIRE_STEP)
     End Function
 
